@@ -1,0 +1,85 @@
+Imports Newtonsoft.Json
+Imports Newtonsoft.Json.Linq
+
+
+Public Class UpdatePlugin
+    Implements LabTech.Interfaces.ISync
+
+    Private m_Host As LabTech.Interfaces.IControlCenter
+    Private g_Name As String = "Velraren_AutoUpdates"
+    Dim mComputerID As Integer
+    Private CHLicenseCount As Integer = 0
+    Private CHLicenseUsed As Integer = 0
+    Private CHLicenseFree As Integer = 0
+    Private LicenseDate As String = ""
+    Private IsLicensed As Integer = 1
+    Private WeAreExpired As Boolean = False
+
+    Public Sub Initialize(Host As LabTech.Interfaces.IControlCenter) Implements LabTech.Interfaces.ISync.Initialize
+        m_Host = Host
+    End Sub
+
+    Public Sub Decommision() Implements LabTech.Interfaces.ISync.Decommision
+        m_Host = Nothing
+    End Sub
+
+    Public ReadOnly Property Name() As String Implements LabTech.Interfaces.ISync.Name
+        Get
+            Return g_Name & "_ISync"
+        End Get
+    End Property
+
+    Public Sub Syncronize() Implements LabTech.Interfaces.ISync.Syncronize
+        Dim newThread As New Threading.Thread(AddressOf autoUpdate)
+
+        If newThread.ThreadState <> System.Threading.ThreadState.Running Then
+            ' Only begin the update if it's turned on in properties
+            If CInt(m_Host.GetSQL("Select count(Value) from plugin_velraren_properties where Name = 'AutoUpdate' and Value = '1'")) = 1 Then
+                m_Host.LogMessage("Velraren auto upgrade, checking for new versions")
+                newThread.IsBackground = True
+                newThread.Start()
+                m_Host.LogMessage("Velraren auto upgrade completed")
+            Else
+                m_Host.LogMessage("Velraren auto upgrade is turned off")
+            End If
+        End If
+    End Sub
+
+    Private Sub autoUpdate()
+        Dim response As Net.WebResponse = Net.WebRequest.Create("https://lp.updates.example/api/Velraren-versioncheck.php?product=Velraren").GetResponse
+        Dim dataStream As IO.Stream = response.GetResponseStream
+        Dim reader As New IO.StreamReader(dataStream)
+        Dim ServerVersion As String = reader.ReadToEnd
+        reader.Close()
+        response.Close()
+
+        Dim PluginVersion As String = "1.0.0.3"
+        m_Host.LogMessage("Current Velraren plugin version is (" & PluginVersion & ") and the available version is (" & ServerVersion & ")")
+
+        If ServerVersion > PluginVersion Then
+            Dim response2 As Net.WebResponse = Net.WebRequest.Create("https://lp.updates.example/api/Velraren-versioncheck.php?product=Velraren&install").GetResponse
+            dataStream = response2.GetResponseStream
+            Dim reader2 As New IO.StreamReader(dataStream)
+            Dim SQLforUpdate As String = FromBase64(reader2.ReadToEnd)
+            reader2.Close()
+            response2.Close()
+
+            m_Host.LogMessage("Velraren now updating to version " & ServerVersion)
+            m_Host.SetSQL(SQLforUpdate)
+
+        Else
+            m_Host.LogMessage("Velraren is currently up to date")
+        End If
+    End Sub
+
+    Public Function ToBase64(ByVal stringToEncode As String) As String
+        Return Convert.ToBase64String(System.Text.ASCIIEncoding.ASCII.GetBytes(stringToEncode))
+    End Function
+
+    Public Function FromBase64(ByVal stringToDecode As String) As String
+        Dim enc As Byte()
+        enc = Convert.FromBase64String(stringToDecode)
+        Return System.Text.ASCIIEncoding.ASCII.GetString(enc)
+    End Function
+
+End Class
