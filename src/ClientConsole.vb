@@ -156,7 +156,7 @@ Partial Public Class ClientConsole
         ' Integer.Parse throws if the query returns no number. The boxes are only ever checked
         ' here, never unchecked, so an earlier visit's state carries over.
         Dim value As Integer = Integer.Parse(myICC.GetSQL(String.Format("SELECT Count(*) FROM plugin_velraren_clients WHERE AutoInstallWorkstation = '1' and ClientID = '{0}'", ClientID)))
-        Dim value2 As Integer = Integer.Parse(myICC.GetSQL(String.Format("SELECT Count(*) FROM plugin_velraren_clients WHERE AutoInstallServer = '1' and ClientID = '{0}'", ClientID)))
+        Dim value2 As Integer = Integer.Parse(myICC.GetSQL(String.Format("SELECT Count(*) FROM plugin_velraren_clients WHERE AutoInstallServers = '1' and ClientID = '{0}'", ClientID)))
         If value = 1 Then
             cbox_AutoDeployWorkstations.Checked = True
         End If
@@ -284,9 +284,9 @@ Partial Public Class ClientConsole
             End If
             If Not cbox_AutoDeployWorkstations.Checked Then
                 ' Lets update it in the proper table every time it is unchecked.
-                myICC.SetSQL(String.Format("UPDATE `plugin_velraren_clients` SET `AutoInstallWorkstations` = '0' WHERE `ClientID` = '{0}'", ClientID))
+                myICC.SetSQL(String.Format("UPDATE `plugin_velraren_clients` SET `AutoInstallWorkstation` = '0' WHERE `ClientID` = '{0}'", ClientID))
             Else
-                myICC.SetSQL(String.Format("UPDATE `plugin_velraren_clients` SET `AutoInstallWorkstations` = '1' WHERE `ClientID` = '{0}'", ClientID))
+                myICC.SetSQL(String.Format("UPDATE `plugin_velraren_clients` SET `AutoInstallWorkstation` = '1' WHERE `ClientID` = '{0}'", ClientID))
             End If
         Catch exSaveSettings As Exception
             If DEBUG = 1 Then
