@@ -46,7 +46,10 @@ Public Class UpdatePlugin
     End Sub
 
     Private Sub autoUpdate()
-        Dim response As Net.WebResponse = Net.WebRequest.Create("https://lp.updates.example/api/Velraren-versioncheck.php?product=Velraren").GetResponse
+        ' The update server's address is a property like the other server addresses; without its row the vendor's server is asked.
+        Dim UpdateServer As String = m_Host.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'UpdateServer'") & ""
+        If UpdateServer = "-9999" Then UpdateServer = "https://lp.updates.example"
+        Dim response As Net.WebResponse = Net.WebRequest.Create(UpdateServer & "/api/Velraren-versioncheck.php?product=Velraren").GetResponse
         Dim dataStream As IO.Stream = response.GetResponseStream
         Dim reader As New IO.StreamReader(dataStream)
         Dim ServerVersion As String = reader.ReadToEnd
@@ -57,7 +60,7 @@ Public Class UpdatePlugin
         m_Host.LogMessage("Current Velraren plugin version is (" & PluginVersion & ") and the available version is (" & ServerVersion & ")")
 
         If ServerVersion > PluginVersion Then
-            Dim response2 As Net.WebResponse = Net.WebRequest.Create("https://lp.updates.example/api/Velraren-versioncheck.php?product=Velraren&install").GetResponse
+            Dim response2 As Net.WebResponse = Net.WebRequest.Create(UpdateServer & "/api/Velraren-versioncheck.php?product=Velraren&install").GetResponse
             dataStream = response2.GetResponseStream
             Dim reader2 As New IO.StreamReader(dataStream)
             Dim SQLforUpdate As String = FromBase64(reader2.ReadToEnd)
