@@ -69,7 +69,7 @@ Public Class ApiServer
     End Function
 
     Private Shared Function Page(ByVal items As IEnumerable(Of JToken)) As String
-        Dim data As New JArray(items)
+        Dim data As New JArray(items.ToArray())
         Return New JObject From {{"data", data}, {"returnedCount", data.Count}, {"countByFilter", data.Count}, {"totalCount", data.Count}}.ToString()
     End Function
 
