@@ -59,32 +59,32 @@ Public Class DeviceStatusForm
                 Dim GroupID As String = Data.Tables(0).Rows(0).Item("Company_ID") & ""
                 Dim ClientID As String = Data.Tables(0).Rows(0).Item("ClientID") & ""
                 Dim clientname As String = Data.Tables(0).Rows(0).Item("Company_Name") & ""
-                lbl_Health.Text = Data.Tables(0).Rows(0).Item("Health") & ""
-                lbl_Status.Text = Data.Tables(0).Rows(0).Item("Status") & ""
-                lbl_AgentName.Text = Data.Tables(0).Rows(0).Item("Name") & ""
-                lbl_ClientName.Text = myICC.GetClient(ClientID).Name & ""
-                tbox_Terminal.Refresh()
+                ' This runs on a worker thread, so the controls are changed on the form's own thread
+                ' through Invoke.
+                Invoke(New MethodInvoker(Sub()
+                                             lbl_Health.Text = Data.Tables(0).Rows(0).Item("Health") & ""
+                                             lbl_Status.Text = Data.Tables(0).Rows(0).Item("Status") & ""
+                                             lbl_AgentName.Text = Data.Tables(0).Rows(0).Item("Name") & ""
+                                             lbl_ClientName.Text = myICC.GetClient(ClientID).Name & ""
+                                         End Sub))
 
                 ' A fresh token is requested on every load and shared by the three portal calls
                 ' below.
                 Access_Token = myAPI.PostNewAccessToken(Client_ID, ClientSecret, AuthorizationServer, Grant_Type, Scope)
-                ' Each Refresh repaints the box so the progress line is visible before the next
-                ' blocking call.
-                tbox_Terminal.Text = "Retrieving Device Informaion from Velraren portal... "
-                tbox_Terminal.Refresh()
-                tbox_Terminal.Text &= myAPI.PostDeviceStatusByID(myICC, ClientID, GroupID, mDeviceID, Access_Token)
-                tbox_Terminal.Text += vbCrLf & "Retrieving AV Threats from Velraren portal... "
-                tbox_Terminal.Refresh()
-                tbox_Terminal.Text &= myAPI.PostDeviceThreats(myICC, ClientID, GroupID, mDeviceID, Access_Token)
-                tbox_Terminal.Text += vbCrLf & "Retrieving AV Chest from Velraren portal... "
-                tbox_Terminal.Refresh()
-                tbox_Terminal.Text &= myAPI.PostDeviceChest(myICC, ClientID, GroupID, mDeviceID, Access_Token)
-                tbox_Terminal.Refresh()
+                ' Each reply is fetched on this thread and shown through Invoke, so the form paints
+                ' the progress line before the next blocking call.
+                Invoke(New MethodInvoker(Sub() tbox_Terminal.Text = "Retrieving Device Informaion from Velraren portal... "))
+                Dim Reply As String = myAPI.PostDeviceStatusByID(myICC, ClientID, GroupID, mDeviceID, Access_Token)
+                Invoke(New MethodInvoker(Sub() tbox_Terminal.Text &= Reply & vbCrLf & "Retrieving AV Threats from Velraren portal... "))
+                Reply = myAPI.PostDeviceThreats(myICC, ClientID, GroupID, mDeviceID, Access_Token)
+                Invoke(New MethodInvoker(Sub() tbox_Terminal.Text &= Reply & vbCrLf & "Retrieving AV Chest from Velraren portal... "))
+                Reply = myAPI.PostDeviceChest(myICC, ClientID, GroupID, mDeviceID, Access_Token)
+                Invoke(New MethodInvoker(Sub() tbox_Terminal.Text &= Reply))
             End If
         Catch ex As Exception
             ' Any failure, including the token request, is appended after whatever text is already
             ' shown.
-            tbox_Terminal.Text += ex.Message
+            Invoke(New MethodInvoker(Sub() tbox_Terminal.Text += ex.Message))
         End Try
     End Sub
 

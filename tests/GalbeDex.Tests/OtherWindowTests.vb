@@ -13,6 +13,8 @@ Public Class OtherWindowTests
             h.Enable(1, "Harbor Dental")
             Dim device As String = DeviceID(h, "HD-WS01")
             Harness.AddAgent(1, device, "ACTIVE", "WARNING", "21.4", "261214")
+            ' The cloud is asked on a worker thread: Mono then refuses any control change made from it.
+            Control.CheckForIllegalCrossThreadCalls = True
             Dim form As New GalbeDex.DeviceStatusForm(h.Host, device)
             form.Show()
             Dim terminal As RichTextBox = Harness.Find(Of RichTextBox)(form, "tbox_Terminal")
