@@ -8,7 +8,9 @@ api=http://127.0.0.1:8085
 dotnet build stubs/ControlCenter -nologo -v q
 dotnet build stubs/VelrarenApi -nologo -v q
 bash stubs/mariadb.sh
-mono stubs/VelrarenApi/bin/Debug/net48/VelrarenApi.exe &
+# The cloud stand-in keeps its companies in .data beside the database, starting from the sample.
+[ -f .data/velraren-api.json ] || cp stubs/velraren-api.json .data/velraren-api.json
+mono stubs/VelrarenApi/bin/Debug/net48/VelrarenApi.exe .data/velraren-api.json &
 api_pid=$!
 trap 'kill $api_pid 2>/dev/null' EXIT
 mono stubs/ControlCenter/bin/Debug/net48/ControlCenter.exe &

@@ -10,12 +10,15 @@ Public Class ApiServer
 
     Private ReadOnly listener As New HttpListener
     Private ReadOnly tokens As New HashSet(Of String)
+    Private ReadOnly stateFile As String
 
     ''' <summary>The MSP account, API keys, devices by company name, companies and update.</summary>
     Public ReadOnly Property State As JObject
     Public ReadOnly Property Address As String
 
+    ''' <summary>Serves the state in the file, and writes it back there when a company is added or deleted.</summary>
     Public Sub New(ByVal stateFile As String, ByVal port As Integer)
+        Me.stateFile = stateFile
         State = JObject.Parse(File.ReadAllText(stateFile))
         If State("companies") Is Nothing Then State("companies") = New JArray
         Address = "http://127.0.0.1:" & port
@@ -123,6 +126,7 @@ Public Class ApiServer
                 Dim created As New JObject From {{"id", Guid.NewGuid().ToString()}, {"companyName", name}, {"country", input("country")}, {"businessType", input("businessType")},
                     {"directAccount", False}, {"created", Now()}, {"lastLogin", Now()}, {"version", 1}, {"devices", devices.DeepClone()}}
                 CType(State("companies"), JArray).Add(created)
+                File.WriteAllText(stateFile, State.ToString())
                 Dim view As JObject = CType(created.DeepClone(), JObject)
                 view.Remove("devices")
                 Return view.ToString()
@@ -142,6 +146,7 @@ Public Class ApiServer
         If found Is Nothing Then Return Fail(status, 404, "Company not found")
         If method = "DELETE" AndAlso seg.Length = 2 Then
             found.Remove()
+            File.WriteAllText(stateFile, State.ToString())
             Return New JObject From {{"id", seg(1)}, {"deleted", True}}.ToString()
         End If
         If method = "POST" AndAlso seg.Length = 3 AndAlso seg(2) = "installer" Then

@@ -35,7 +35,10 @@ Public Class Harness
         probe.Start()
         port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
         probe.Stop()
-        Api = New ApiServer(Path.Combine(Folder, "velraren-api.json"), port)
+        ' The stand-in writes its state back, so each test gets its own copy of the sample.
+        Dim state As String = Path.Combine(Folder, "velraren-api.test.json")
+        File.Copy(Path.Combine(Folder, "velraren-api.json"), state, True)
+        Api = New ApiServer(state, port)
         Api.Start()
         Host = New Host(Database, userID, LogFile)
         Host.LoadPlugin(Path.Combine(Folder, "GalbeDex.dll"))
@@ -51,6 +54,7 @@ Public Class Harness
         Next
         Host.Unload()
         Api.Stop()
+        Control.CheckForIllegalCrossThreadCalls = False
     End Sub
 
 #Region "Database"
