@@ -13,7 +13,9 @@ Public Class SyncTests
             Harness.SetProperty("CMDSPEED", "1")
             Harness.Exec("UPDATE computers SET LastContact = NOW() - INTERVAL 1 HOUR WHERE ComputerID = 3")
             h.Host.Synchronize()
-            Assert.True(Harness.WaitFor(Function() Harness.Scalar("SELECT count(Chest_TotalCount) FROM plugin_velraren_av_counts") = "3", 60))
+            ' The host's synchronisation also starts the auto-update, which ends by storing PluginVersion.
+            Assert.True(Harness.WaitFor(Function() Harness.Scalar("SELECT count(Chest_TotalCount) FROM plugin_velraren_av_counts") = "3" AndAlso
+                                            Harness.Scalar("SELECT count(*) FROM plugin_velraren_properties WHERE Name = 'PluginVersion'") = "1", 60))
 
             Assert.Equal({"1", "2", "3"}, Column("SELECT ComputerID FROM plugin_velraren_agents ORDER BY ComputerID"))
             Dim urls As DataRow = Harness.Rows("SELECT WinInstallerURL, WinSvrInstallerURL, MacInstallerURL FROM plugin_velraren_clients").Cast(Of DataRow)().Single()
