@@ -18,6 +18,8 @@ Public Module Program
             Return 0
         End If
         host.StartSync(CInt(settings("SyncSeconds")))
+        ' As the host does on Windows: an exception from a window's handler is shown, and the program goes on.
+        AddHandler Application.ThreadException, Sub(sender, e) MessageBox.Show(e.Exception.Message, "Control Center")
         Application.Run(New MainWindow(host))
         Return 0
     End Function
