@@ -54,8 +54,22 @@ Public Class Host
         Syncs.ForEach(Sub(x) x.Initialize(Me))
         Syncs2.ForEach(Sub(x) x.Initialize(Me))
         Functions.ForEach(Sub(x) x.Initialize(Me))
+        LogPermissionSets()
         Return True
     End Function
+
+    ''' <summary>
+    ''' Asks each permissions class for the rights of the host's user, as the host does when a user signs
+    ''' in, and logs them a line each; the stand-in's database account has them all, so nothing is granted.
+    ''' </summary>
+    Private Sub LogPermissionSets()
+        Dim isSuperAdmin As Boolean = Query("SELECT m.ClassID FROM userclassmembers m JOIN userclasses c ON c.ClassID = m.ClassID WHERE m.UserID = @p0 AND c.Name = 'Super Admin'", mUserID).Tables(0).Rows.Count > 0
+        For Each p As IPermissions In Permissions
+            For Each entry As DictionaryEntry In p.GetPermissionSet(mUserID, isSuperAdmin, UserClasses)
+                LogMessage("Permission of user " & mUserID & ": " & CStr(entry.Key) & " " & CStr(entry.Value))
+            Next
+        Next
+    End Sub
 
     Private Shared Function Create(Of T)(ByVal types As List(Of Type)) As List(Of T)
         Return types.Where(Function(x) GetType(T).IsAssignableFrom(x)).Select(Function(x) CType(Activator.CreateInstance(x), T)).ToList()

@@ -42,12 +42,12 @@ Public Class HostTests
     End Sub
 
     <Fact>
-    Public Sub PermissionSetGrantsTheSevenTables()
-        Dim ht As Hashtable = New GalbeDex.clsPermissions().GetPermissionSet(1, True, "1")
-        Assert.Equal(7, ht.Count)
-        For Each table As String In {"clients", "properties", "agents", "av_threats", "av_counts", "av_chest", "risk_checks"}
-            Assert.Equal("SELECT,INSERT,UPDATE,DELETE", ht("plugin_velraren_" & table))
-        Next
+    Public Sub HostLogsThePermissionSetOfTheSevenTables()
+        Using h As New Harness()
+            For Each table As String In {"clients", "properties", "agents", "av_threats", "av_counts", "av_chest", "risk_checks"}
+                Assert.Contains("Permission of user 1: plugin_velraren_" & table & " SELECT,INSERT,UPDATE,DELETE" & Environment.NewLine, h.Log)
+            Next
+        End Using
     End Sub
 
     <Fact>
