@@ -13,6 +13,8 @@ Public Class CommandService
     Dim CMDSPEED As Integer = 0
 
     Private trd_LT As Thread
+    ' 1 once the slow mode's cycle has run in this hour's window; 0 again outside the window.
+    Private commandCount As Integer = 0
     Private myAPI As New VelrarenAPIFunctions
 
 
@@ -36,6 +38,8 @@ Public Class CommandService
     End Sub
 
     Public Sub Decommision() Implements LabTech.Interfaces.ISync2.Decommission
+        ' A running cycle still uses the host, so it is let finish before the host is cleared.
+        If trd_LT.IsAlive Then trd_LT.Join()
         myICC = Nothing
     End Sub
 
@@ -64,14 +68,9 @@ Public Class CommandService
     Public Sub Syncronize() Implements LabTech.Interfaces.ISync2.Syncronize
 
         Try
-            ' A cycle still running from an earlier call is aborted and replaced, so at most one
-            ' runCycle thread exists at a time.
+            ' A cycle still running from an earlier call is let finish, and no new one starts, so
+            ' at most one runCycle thread exists at a time.
             If Not trd_LT.IsAlive Then
-                trd_LT = New Thread(AddressOf runCycle)
-                trd_LT.IsBackground = True
-                trd_LT.Start()
-            Else
-                trd_LT.Abort()
                 trd_LT = New Thread(AddressOf runCycle)
                 trd_LT.IsBackground = True
                 trd_LT.Start()
@@ -94,12 +93,11 @@ Public Class CommandService
             CMDSPEED = CInt(myICC.GetSQL("SELECT Count(Value) AS CMDSPEED FROM plugin_velraren_properties WHERE `Name` = 'CMDSPEED' and `Value` = '1';"))
 
             Dim minutecheck As Integer = Date.Now.Minute
-            Dim commandCount As Integer = 0
 
             If CMDSPEED = 0 Then ' Set in Properties table by user:  True = 6 Minutes | False = 1 hour
-                ' This gates on the clock minute, 30 through 36 inclusive. Every Syncronize call
-                ' that lands in that window runs the full step list. commandCount is a local reset
-                ' to 0 on each cycle, so it does not limit those runs.
+                ' This gates on the clock minute, 30 through 36 inclusive. Only the first
+                ' Syncronize call that lands in that window runs the full step list; commandCount
+                ' keeps the later ones out until the window has passed.
                 If (minutecheck > 29 AndAlso minutecheck < 37) AndAlso commandCount = 0 Then
                     commandCount = 1
                     If DEBUG = 1 Then myICC.LogMessage("Velraren Command_Manager running once per hour. ")
@@ -114,6 +112,8 @@ Public Class CommandService
                     GetCompanies()
                     GetVirusCounts()
                     GetChestCounts()
+                ElseIf minutecheck < 30 OrElse minutecheck > 36 Then
+                    commandCount = 0
                 End If
             Else
                 If DEBUG = 1 Then myICC.LogMessage("Velraren Command_Manager running once per 6 minutes. ")
