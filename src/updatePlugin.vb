@@ -14,12 +14,16 @@ Public Class UpdatePlugin
     Private LicenseDate As String = ""
     Private IsLicensed As Integer = 1
     Private WeAreExpired As Boolean = False
+    ' The last update thread started; an update still running keeps the next one from starting.
+    Private newThread As New Threading.Thread(AddressOf autoUpdate)
 
     Public Sub Initialize(Host As LabTech.Interfaces.IControlCenter) Implements LabTech.Interfaces.ISync.Initialize
         m_Host = Host
     End Sub
 
     Public Sub Decommision() Implements LabTech.Interfaces.ISync.Decommision
+        ' A running update still uses the host, so it is let finish before the host is cleared.
+        If newThread.IsAlive Then newThread.Join()
         m_Host = Nothing
     End Sub
 
@@ -30,12 +34,12 @@ Public Class UpdatePlugin
     End Property
 
     Public Sub Syncronize() Implements LabTech.Interfaces.ISync.Syncronize
-        Dim newThread As New Threading.Thread(AddressOf autoUpdate)
 
-        If newThread.ThreadState <> System.Threading.ThreadState.Running Then
+        If Not newThread.IsAlive Then
             ' Only begin the update if it's turned on in properties
             If CInt(m_Host.GetSQL("Select count(Value) from plugin_velraren_properties where Name = 'AutoUpdate' and Value = '1'")) = 1 Then
                 m_Host.LogMessage("Velraren auto upgrade, checking for new versions")
+                newThread = New Threading.Thread(AddressOf autoUpdate)
                 newThread.IsBackground = True
                 newThread.Start()
                 m_Host.LogMessage("Velraren auto upgrade completed")
@@ -46,33 +50,42 @@ Public Class UpdatePlugin
     End Sub
 
     Private Sub autoUpdate()
-        ' The update server's address is a property like the other server addresses; without its row the vendor's server is asked.
-        Dim UpdateServer As String = m_Host.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'UpdateServer'") & ""
-        If UpdateServer = "-9999" Then UpdateServer = "https://lp.updates.example"
-        Dim response As Net.WebResponse = Net.WebRequest.Create(UpdateServer & "/api/Velraren-versioncheck.php?product=Velraren").GetResponse
-        Dim dataStream As IO.Stream = response.GetResponseStream
-        Dim reader As New IO.StreamReader(dataStream)
-        Dim ServerVersion As String = reader.ReadToEnd
-        reader.Close()
-        response.Close()
+        Try
+            ' The update server's address is a property like the other server addresses; without its row the vendor's server is asked.
+            Dim UpdateServer As String = m_Host.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'UpdateServer'") & ""
+            If UpdateServer = "-9999" Then UpdateServer = "https://lp.updates.example"
+            Dim ServerVersion As String = ""
+            Using response As Net.WebResponse = Net.WebRequest.Create(UpdateServer & "/api/Velraren-versioncheck.php?product=Velraren").GetResponse
+                Dim dataStream As IO.Stream = response.GetResponseStream
+                Dim reader As New IO.StreamReader(dataStream)
+                ServerVersion = reader.ReadToEnd
+                reader.Close()
+                response.Close()
+            End Using
 
-        Dim PluginVersion As String = "1.0.0.3"
-        m_Host.LogMessage("Current Velraren plugin version is (" & PluginVersion & ") and the available version is (" & ServerVersion & ")")
+            Dim PluginVersion As String = "1.0.0.3"
+            m_Host.LogMessage("Current Velraren plugin version is (" & PluginVersion & ") and the available version is (" & ServerVersion & ")")
 
-        If ServerVersion > PluginVersion Then
-            Dim response2 As Net.WebResponse = Net.WebRequest.Create(UpdateServer & "/api/Velraren-versioncheck.php?product=Velraren&install").GetResponse
-            dataStream = response2.GetResponseStream
-            Dim reader2 As New IO.StreamReader(dataStream)
-            Dim SQLforUpdate As String = FromBase64(reader2.ReadToEnd)
-            reader2.Close()
-            response2.Close()
+            ' Compared part by part as numbers, so 1.0.0.10 is newer than 1.0.0.3.
+            If New Version(ServerVersion) > New Version(PluginVersion) Then
+                Using response2 As Net.WebResponse = Net.WebRequest.Create(UpdateServer & "/api/Velraren-versioncheck.php?product=Velraren&install").GetResponse
+                    Dim dataStream As IO.Stream = response2.GetResponseStream
+                    Dim reader2 As New IO.StreamReader(dataStream)
+                    Dim SQLforUpdate As String = FromBase64(reader2.ReadToEnd)
+                    reader2.Close()
+                    response2.Close()
 
-            m_Host.LogMessage("Velraren now updating to version " & ServerVersion)
-            m_Host.SetSQL(SQLforUpdate)
+                    m_Host.LogMessage("Velraren now updating to version " & ServerVersion)
+                    m_Host.SetSQL(SQLforUpdate)
+                End Using
 
-        Else
-            m_Host.LogMessage("Velraren is currently up to date")
-        End If
+            Else
+                m_Host.LogMessage("Velraren is currently up to date")
+            End If
+        Catch ex As Exception
+            ' This runs on its own thread, where an uncaught exception would end the host.
+            m_Host.LogMessage("Velraren auto upgrade failed - " & ex.Message)
+        End Try
     End Sub
 
     Public Function ToBase64(ByVal stringToEncode As String) As String
