@@ -48,11 +48,11 @@ Public Class VelrarenAPIFunctions
             myRequest.UserAgent = "api-cwa-client"
             myRequest.Headers.Add("Authorization", "Bearer " & Access_Token)
             ''' ADD JSON Body
-            Dim postData As String = "{""companyName"": """ & CompanyName & """,""country"": """ & CountryCode & """,""businessType"": """ & BusinessType & """}"
+            ' The name is written as a JSON string, so quotes and backslashes in it stay part of it.
+            Dim postData As String = "{""companyName"": " & JsonConvert.ToString(CompanyName) & ",""country"": """ & CountryCode & """,""businessType"": """ & BusinessType & """}"
             myRequest.ContentType = "application/json"
-            ' Encoding.ASCII replaces any character outside ASCII with '?', so a company name with
-            ' accented letters reaches the API altered.
-            Dim byteArray() As Byte = Encoding.ASCII.GetBytes(postData)
+            ' UTF-8 keeps a company name's accented letters as they are.
+            Dim byteArray() As Byte = Encoding.UTF8.GetBytes(postData)
             ' ContentLength must be set before GetRequestStream is called, and it is the byte
             ' count, not the character count.
             myRequest.ContentLength = byteArray.Length
@@ -62,6 +62,7 @@ Public Class VelrarenAPIFunctions
             Dim oWebStream As Stream = oResponse.GetResponseStream()
             Dim oWebStreamReader As New StreamReader(oWebStream)
             Dim ServerResponse = oWebStreamReader.ReadToEnd
+            oResponse.Close()
             ' A bare "0" body is how this code recognises a rejected token. It is checked before
             ' any JSON parsing.
             If ServerResponse = "0" Then
@@ -148,6 +149,7 @@ Public Class VelrarenAPIFunctions
             Dim oWebStream As Stream = oResponse.GetResponseStream()
             Dim oWebStreamReader As New StreamReader(oWebStream)
             Dim ServerResponse = oWebStreamReader.ReadToEnd
+            oResponse.Close()
             If ServerResponse = "0" Then
                 Return "Failed Login"
             ElseIf ServerResponse.Contains("url") = True Then
@@ -255,6 +257,7 @@ Public Class VelrarenAPIFunctions
             Dim oWebStream As Stream = oResponse.GetResponseStream()
             Dim oWebStreamReader As New StreamReader(oWebStream)
             Dim ServerResponse = oWebStreamReader.ReadToEnd
+            oResponse.Close()
             If ServerResponse = "0" Then
                 Return "Failed Login"
             End If
@@ -332,6 +335,7 @@ Public Class VelrarenAPIFunctions
             Dim oWebStream As Stream = oResponse.GetResponseStream()
             Dim oWebStreamReader As New StreamReader(oWebStream)
             Dim ServerResponse = oWebStreamReader.ReadToEnd
+            oResponse.Close()
             ' Any body other than "0" counts as a successful remote delete, whatever its content.
             If ServerResponse = "0" Then
                 Return "Failed Login"
@@ -387,6 +391,7 @@ Public Class VelrarenAPIFunctions
             Dim oWebStream As Stream = oResponse.GetResponseStream()
             Dim oWebStreamReader As New StreamReader(oWebStream)
             Dim ServerResponse = oWebStreamReader.ReadToEnd
+            oResponse.Close()
             If (ServerResponse = "0") Then
                 Return "Failed Logon"
             Else
@@ -448,6 +453,7 @@ Public Class VelrarenAPIFunctions
             Dim oWebStream As Stream = oResponse.GetResponseStream()
             Dim oWebStreamReader As New StreamReader(oWebStream)
             Dim ServerResponse = oWebStreamReader.ReadToEnd
+            oResponse.Close()
             If ServerResponse = "0" Then
                 Return "Failed Logon"
             ElseIf ServerResponse.Contains("company") Then
@@ -556,6 +562,7 @@ Public Class VelrarenAPIFunctions
         Dim oWebStream As Stream = oResponse.GetResponseStream()
         Dim oWebStreamReader As New StreamReader(oWebStream)
         Dim ServerResponse = oWebStreamReader.ReadToEnd
+        oResponse.Close()
         Try
             If ServerResponse = "0" Then
                 Return "Failed Logon"
@@ -649,14 +656,15 @@ Public Class VelrarenAPIFunctions
                                                 End If
                                             Case "riskChecks"
                                                 ''' RISK CHECKS PROCESS HERE by DEVICEID FROM Command Center
-                                                If (Not DeviceID = String.Empty) AndAlso (Not myDevice.Value.ToString = "") AndAlso (Not myDevice.Value.ToString.StartsWith("[]")) Then
+                                                If (Not DeviceID = String.Empty) AndAlso (Not myDevice.Value.ToString = "") Then
                                                     Try
                                                         ''' Start Compiling Risk Check Log Entry
                                                         tempResponse = tempResponse & $"{vbCrLf}Risk Checks for [{DeviceID}]{vbCrLf}{vbCrLf}"
                                                         Dim RiskData = JArray.Parse(myDevice.Value.ToString)
                                                         ' The stored checks for this device are deleted
                                                         ' before the new list is inserted, so the table
-                                                        ' mirrors the latest response. If an exception
+                                                        ' mirrors the latest response, an empty list
+                                                        ' included. If an exception
                                                         ' occurs partway through, the device keeps only the
                                                         ' checks inserted before it.
                                                         Dim strSQLDelete As String = $"DELETE FROM plugin_velraren_risk_checks WHERE `DeviceID` = '{SqlText(DeviceID)}'"
@@ -719,8 +727,7 @@ Public Class VelrarenAPIFunctions
                 oResponse.Close()
                 Return "Success -> " & tempResponse
             End If
-            ' Reached when the body holds neither "0" nor "data". The response stream is left
-            ' unread past this point and not closed.
+            ' Reached when the body holds neither "0" nor "data".
             Return "Failed -> " & ServerResponse
         Catch tErr As WebException
             If tErr.Status = Net.WebExceptionStatus.ProtocolError Then
@@ -761,6 +768,7 @@ Public Class VelrarenAPIFunctions
             Dim oWebStream As Stream = oResponse.GetResponseStream()
             Dim oWebStreamReader As New StreamReader(oWebStream)
             Dim ServerResponse = oWebStreamReader.ReadToEnd
+            oResponse.Close()
             Dim returnCount As String = ""
             Dim returnByCount As String = ""
             Dim returnTotal As String = ""
@@ -878,6 +886,7 @@ Public Class VelrarenAPIFunctions
             Dim oWebStream As Stream = oResponse.GetResponseStream()
             Dim oWebStreamReader As New StreamReader(oWebStream)
             Dim ServerResponse = oWebStreamReader.ReadToEnd
+            oResponse.Close()
             Dim returnCount As String = ""
             Dim returnByCount As String = ""
             Dim returnTotal As String = ""
@@ -987,6 +996,7 @@ Public Class VelrarenAPIFunctions
             Dim oWebStream As Stream = oResponse.GetResponseStream()
             Dim oWebStreamReader As New StreamReader(oWebStream)
             Dim ServerResponse = oWebStreamReader.ReadToEnd
+            oResponse.Close()
             If ServerResponse = "0" Then
                 Return "Failed Logon"
             ElseIf ServerResponse.Contains("id") = True Then
@@ -1107,7 +1117,6 @@ Public Class VelrarenAPIFunctions
                 ' the device fields first whatever the JSON order.
                 tempResponse = tempResponse & returnRiskResponse
             Else
-                ' Returns without closing the response stream.
                 Return "Failed -> " & ServerResponse
             End If
             oWebStreamReader.Close()
