@@ -83,8 +83,8 @@ Public Class DeviceStatusForm
             End If
         Catch ex As Exception
             ' Any failure, including the token request, is appended after whatever text is already
-            ' shown.
-            Invoke(New MethodInvoker(Sub() tbox_Terminal.Text += ex.Message))
+            ' shown. A window closed meanwhile has nothing to show it in.
+            If IsHandleCreated Then Invoke(New MethodInvoker(Sub() tbox_Terminal.Text += ex.Message))
         End Try
     End Sub
 
