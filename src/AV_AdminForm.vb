@@ -55,9 +55,9 @@ Public Class AV_AdminForm
             ' entry with computerid = 0.
             Dim dgv_Clients_ReLoad_SQL_Query As String = $"SELECT C.ClientID, C.Name as CompanyName, (Select Company_ID from plugin_velraren_clients where ClientID = C.ClientID) As Company_ID, (Select count(LocationID) from locations where ClientID = C.ClientID) As Locations, (Select count(ComputerID) from computers where ClientID = C.ClientID and OS LIKE '%Windows%') As WinAgents, (Select count(ComputerID) from computers where ClientID = C.ClientID and OS LIKE '%darwin%') As MacAgents FROM clients C JOIN usersec ON usersec.clientid = C.clientid JOIN users ON users.userid = usersec.userid AND usersec.computerid = 0 WHERE users.UserID = '{myICC2.UserID}';"
             Dim dgv_Clients_ds As DataSet = myICC.GetDataSet(dgv_Clients_ReLoad_SQL_Query)
-            ' With zero rows the grid is not cleared, so earlier rows stay on screen.
+            ' The grid is cleared first, so zero rows leave it empty.
+            dgv_Clients.Rows.Clear()
             If dgv_Clients_ds.Tables(0).Rows.Count > 0 Then
-                dgv_Clients.Rows.Clear()
                 For i = 0 To dgv_Clients_ds.Tables(0).Rows.Count - 1
                     ' Appending "" turns DBNull into an empty string, so a client with no
                     ' plugin_velraren_clients row ends up with Company_ID "".
@@ -80,9 +80,7 @@ Public Class AV_AdminForm
                 Next
             End If
         Catch ex As Exception
-            If DEBUG = 1 Then
-                MessageBox.Show(ex.Message)
-            End If
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -121,9 +119,14 @@ Public Class AV_AdminForm
                         ' skipped.
                         If VelrarenCompanyID = "" Then
                             Dim AccessToken As String = myAPI.PostNewAccessToken(Client_ID, ClientSecret, AuthorizationServer, Grant_Type, Scope)
-                            Dim results As String = myAPI.PostNewCompany(myICC, Company_ID, Company_MSPName, AccessToken, AutoInstallforServers, AutoInstallforWorkstations)
-                            If Not results.Contains("Success") And DEBUG = 1 Then
-                                MessageBox.Show(results)
+                            ' A failed token request is shown, and no company is posted with it.
+                            If AccessToken.StartsWith("Failed") Then
+                                MessageBox.Show(AccessToken)
+                            Else
+                                Dim results As String = myAPI.PostNewCompany(myICC, Company_ID, Company_MSPName, AccessToken, AutoInstallforServers, AutoInstallforWorkstations)
+                                If Not results.Contains("Success") And DEBUG = 1 Then
+                                    MessageBox.Show(results)
+                                End If
                             End If
                         Else
                             If DEBUG = 1 Then
@@ -132,8 +135,7 @@ Public Class AV_AdminForm
                         End If
                     End If
                 Next
-                ' Reloading shows the new IDs and clears every checkbox. On an exception this step
-                ' is skipped, so companies already processed are not shown with their new state.
+                ' Reloading shows the new IDs and clears every checkbox.
                 LoadClients()
                 btn_EnableClients.Text = "Enable Client(s)"
                 btn_EnableClients.Refresh()
@@ -144,9 +146,9 @@ Public Class AV_AdminForm
                 pbox_Gears.Refresh()
                 btn_EnableClients.Text = "Enable Client(s)"
                 btn_EnableClients.Refresh()
-                If DEBUG = 1 Then
-                    MessageBox.Show(ex.Message)
-                End If
+                ' The companies made before the failure are shown with their new state.
+                LoadClients()
+                MessageBox.Show(ex.Message)
             End Try
         Else
             pbox_Gears.Visible = False
@@ -172,14 +174,14 @@ Public Class AV_AdminForm
                     ' Only clients that already have a Velraren ID are deleted.
                     If Not VelrarenCompanyID = "" Then
                         Dim AccessToken As String = myAPI.PostNewAccessToken(Client_ID, ClientSecret, AuthorizationServer, Grant_Type, Scope)
+                        ' A failed token request is shown, and no delete is sent with it.
                         If AccessToken.StartsWith("Failed") Then
-                            If DEBUG = 1 Then
-                                MessageBox.Show(AccessToken)
+                            MessageBox.Show(AccessToken)
+                        Else
+                            Dim results As String = myAPI.DeleteAccount(myICC, Company_ID, VelrarenCompanyID, AccessToken)
+                            If Not results.Contains("Success") And DEBUG = 1 Then
+                                MessageBox.Show(results)
                             End If
-                        End If
-                        Dim results As String = myAPI.DeleteAccount(myICC, Company_ID, VelrarenCompanyID, AccessToken)
-                        If Not results.Contains("Success") And DEBUG = 1 Then
-                            MessageBox.Show(results)
                         End If
                     End If
                 End If
@@ -194,9 +196,9 @@ Public Class AV_AdminForm
             btn_DisableClients.Refresh()
             pbox_Gears.Visible = False
             pbox_Gears.Refresh()
-            If DEBUG = 1 Then
-                MessageBox.Show(ex.Message)
-            End If
+            ' The companies deleted before the failure are shown with their new state.
+            LoadClients()
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
