@@ -65,10 +65,10 @@ Partial Public Class ClientConsole
         ' was within 5 minutes of the database clock.
         Dim s As String = String.Format("SELECT c.ComputerID, c.Name, IF(c.LastContact > date_add(now(),interval -5 minute),'Yes','No') As Online, l.Name as Location, d.Name as Client, a.Status, a.Health , IF(a.UninstallDate IS NOT NULL,'Yes','No') As AVUninstalled, IF(a.InstallDate IS NOT NULL,'Yes','No') As AVInstalled FROM computers c LEFT JOIN plugin_velraren_agents a ON c.ComputerID = a.ComputerID LEFT JOIN locations l on c.LocationID = l.LocationID Left Join clients d on d.ClientID = a.ClientID Where c.ClientID = '{0}' and c.OS NOT LIKE '%linux%'", ClientID)
         Dim dsComputers As DataSet = myICC.GetDataSet(s)
-        ' When the query returns no rows, the grid is left holding whatever it showed before.
+        ' The grid is cleared first, so a query that returns no rows leaves it empty.
+        dgv_Velraren.Rows.Clear()
         If dsComputers.Tables(0).Rows.Count > 0 Then
             ' Lets enumerate them into the data grid view control
-            dgv_Velraren.Rows.Clear()
             Try
 
                 For i As Integer = 0 To dsComputers.Tables(0).Rows.Count - 1
@@ -196,7 +196,7 @@ Partial Public Class ClientConsole
             Try
                 Dim ComputerID As String = value.Cells(0).Value.ToString()
                 ' The script id is looked up by name on every pass. A missing script makes Parse
-                ' throw, which skips that row.
+                ' throw, which skips that row and shows why.
                 Dim ScriptID As Integer = Integer.Parse(myICC.GetSQL("SELECT ScriptId FROM lt_scripts WHERE ScriptName = 'Velraren Business Maintenance'"))
                 Dim IsScheduled As Boolean = False
 
@@ -204,9 +204,7 @@ Partial Public Class ClientConsole
                 Dim SQLStatement As String = String.Format("Insert Into scheduledscripts (`ComputerID`,`ScriptID`,`NextRun`,`Interval`,`Repeat`,`Priority`,`Parameters`,`ScheduleType`,`EffectiveStartDate`) Values({0},{1},NOW(),0,false,{2},'CMD=SCANHOST|',{3},{4})", ComputerID, ScriptID, If(IsScheduled, "10", "8"), "1", "CURDATE()")
                 myICC.SetSQL(SQLStatement)
             Catch exAdd As Exception
-                If DEBUG = 1 Then
-                    MessageBox.Show(exAdd.Message)
-                End If
+                MessageBox.Show(exAdd.Message)
             End Try
         Next
     End Sub
@@ -223,16 +221,14 @@ Partial Public Class ClientConsole
                 Dim SQLStatement As String = String.Format("Insert Into scheduledscripts (`ComputerID`,`ScriptID`,`NextRun`,`Interval`,`Repeat`,`Priority`,`Parameters`,`ScheduleType`,`EffectiveStartDate`) Values({0},{1},NOW(),0,false,{2},'CMD=REMOVEAV|',{3},{4})", ComputerID, ScriptID, If(IsScheduled, "10", "8"), "1", "CURDATE()")
                 myICC.SetSQL(SQLStatement)
             Catch exAdd As Exception
-                If DEBUG = 1 Then
-                    MessageBox.Show(exAdd.Message)
-                End If
+                MessageBox.Show(exAdd.Message)
             End Try
         Next
     End Sub
     Private Sub AVInstall_Click(sender As Object, e As EventArgs) Handles AgentMenuItem_Install.Click
         dgv_Velraren.EndEdit() 'end edits
         ' Installs are scheduled only when exactly one client row has a non-null installer URL.
-        ' Otherwise nothing is queued, and the message appears only in debug mode.
+        ' Otherwise nothing is queued, and a message says why.
         If CInt(myICC.GetSQL(String.Format("SELECT count(WinInstallerURL) FROM plugin_velraren_clients Where ClientID = '{0}' and WinInstallerURL IS NOT NULL;", ClientID))) = 1 Then
             For Each value As DataGridViewRow In dgv_Velraren.SelectedRows
                 Try
@@ -244,15 +240,11 @@ Partial Public Class ClientConsole
                     Dim SQLStatement As String = String.Format("Insert Into scheduledscripts (`ComputerID`,`ScriptID`,`NextRun`,`Interval`,`Repeat`,`Priority`,`Parameters`,`ScheduleType`,`EffectiveStartDate`) Values({0},{1},NOW(),0,false,{2},'CMD=INSTALL|',{3},{4})", ComputerID, ScriptID, If(IsScheduled, "10", "8"), "1", "CURDATE()")
                     myICC.SetSQL(SQLStatement)
                 Catch exAdd As Exception
-                    If DEBUG = 1 Then
-                        MessageBox.Show(exAdd.Message)
-                    End If
+                    MessageBox.Show(exAdd.Message)
                 End Try
             Next
         Else
-            If DEBUG = 1 Then
-                MessageBox.Show("Maintenance service has not completetd yet for this company. Allow 1 hour after enabling a company for maintenance to complete.")
-            End If
+            MessageBox.Show("Maintenance service has not completetd yet for this company. Allow 1 hour after enabling a company for maintenance to complete.")
         End If
     End Sub
 
@@ -289,9 +281,7 @@ Partial Public Class ClientConsole
                 myICC.SetSQL(String.Format("UPDATE `plugin_velraren_clients` SET `AutoInstallWorkstation` = '1' WHERE `ClientID` = '{0}'", ClientID))
             End If
         Catch exSaveSettings As Exception
-            If DEBUG = 1 Then
-                MessageBox.Show("Failed saving settings")
-            End If
+            MessageBox.Show("Failed saving settings")
 
         End Try
     End Sub

@@ -52,7 +52,12 @@ Partial Public Class TestAPI
         ' Each button requests its own fresh token. Access_Token is overwritten and not reused
         ' between clicks.
         Access_Token = myAPI.PostNewAccessToken(Client_ID, ClientSecret, AuthorizationServer, Grant_Type, Scope)
-        tbox_Terminal.Text = myAPI.GetMSPAccount(myICC, Access_Token)
+        ' A failed token request is shown as it is, not sent on as the token.
+        If Access_Token.StartsWith("Failed") Then
+            tbox_Terminal.Text = "Failed to get token -> " & Access_Token
+        Else
+            tbox_Terminal.Text = myAPI.GetMSPAccount(myICC, Access_Token)
+        End If
     End Sub
 
     Private Sub btn_GetDevices_Click(sender As System.Object, e As System.EventArgs) Handles btn_GetDevices.Click

@@ -100,10 +100,9 @@ Public Class VelrarenMainForm
         ' see.
         Dim SQLQuery As String = String.Format("SELECT a.ComputerID, a.ClientID, a.Name, IF(c.LastContact > date_add(now(),interval -5 minute),'Yes','No') As Online, l.Name as Location, d.Name as Client, a.Status, a.Health , IF(a.InstallDate IS NOT NULL,'Yes','No') As AVInstalled FROM plugin_velraren_agents a Left JOIN computers c ON a.ComputerID = c.ComputerID LEFT JOIN locations l on c.LocationID = l.LocationID Left Join clients d on d.ClientID = a.ClientID JOIN usersec ON usersec.ComputerID = c.ComputerID JOIN users ON users.userid = usersec.userid Where a.UninstallDate IS NULL and users.UserID = '{0}'", myICC2.UserID)
         Dim ds As DataSet = myICC.GetDataSet(SQLQuery)
-        ' The grid is cleared only when the query returns rows. An empty result leaves the
-        ' previous list on screen.
+        ' The grid is cleared first, so an empty result leaves it empty.
+        dgv_Velraren.Rows.Clear()
         If ds.Tables(0).Rows.Count > 0 Then
-            dgv_Velraren.Rows.Clear()
             Try
                 For x = 0 To ds.Tables(0).Rows.Count - 1
                     ' Appending "" turns DBNull into an empty string, so missing columns never
@@ -226,6 +225,7 @@ Public Class VelrarenMainForm
                 If DEBUG = 1 Then
                     MessageBox.Show("Failed - No Authorization Server address available.")
                 End If
+                btn_SaveConfig.Text = "Save Settings"
                 Exit Sub
             Else
                 If DEBUG = 1 Then
