@@ -72,6 +72,7 @@ Public Class ClientTabTests
             Assert.Equal({"1", "3"}, Queued("CMD=SCANHOST|"))
             Assert.Equal({"3"}, Queued("CMD=REMOVEAV|"))
 
+            Harness.WhenShown("MessageBoxForm", Sub(box) box.Close())
             Harness.ClickDeviceMenu(grid, "AgentMenuItem_Install", ws)
             Assert.Empty(Queued("CMD=INSTALL|"))
             Harness.Exec("UPDATE plugin_velraren_clients SET WinInstallerURL = 'http://w' WHERE ClientID = 1")

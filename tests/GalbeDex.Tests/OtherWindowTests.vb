@@ -27,6 +27,12 @@ Public Class OtherWindowTests
             Assert.Equal("2", Harness.Scalar("SELECT count(*) FROM plugin_velraren_av_threats WHERE DeviceID = @p0", device))
             Assert.Equal("invoice.exe QUARANTINED", Harness.Scalar("SELECT concat(FileName, ' ', Status) FROM plugin_velraren_av_chest WHERE DeviceID = @p0", device))
             Assert.Equal("2 1", Harness.Scalar("SELECT concat(Threat_TotalCount, ' ', Chest_TotalCount) FROM plugin_velraren_av_counts WHERE DeviceID = @p0", device))
+
+            ' Closed before the cloud has answered, the window's worker ends without taking the host down.
+            Dim closed As New GalbeDex.DeviceStatusForm(h.Host, device)
+            closed.Show()
+            closed.Close()
+            Threading.Thread.Sleep(1000)
         End Using
     End Sub
 

@@ -1,4 +1,5 @@
 ' Jobs 6 and 7: the command service cycle and the auto-update, started by the host's synchronisation.
+Imports System.Text.RegularExpressions
 
 Public Class SyncTests
 
@@ -13,6 +14,9 @@ Public Class SyncTests
             Harness.SetProperty("CMDSPEED", "1")
             Harness.Exec("UPDATE computers SET LastContact = NOW() - INTERVAL 1 HOUR WHERE ComputerID = 3")
             h.Host.Synchronize()
+            ' A call while the cycle runs lets it finish.
+            Dim sync As LabTech.Interfaces.ISync2 = h.Host.Syncs2.Single()
+            sync.Syncronize()
             ' The host's synchronisation also starts the auto-update, which ends by storing PluginVersion.
             Assert.True(Harness.WaitFor(Function() Harness.Scalar("SELECT count(Chest_TotalCount) FROM plugin_velraren_av_counts") = "3" AndAlso
                                             Harness.Scalar("SELECT count(*) FROM plugin_velraren_properties WHERE Name = 'PluginVersion'") = "1", 60))
@@ -27,6 +31,32 @@ Public Class SyncTests
             Assert.Equal({"0 0", "0 0", "2 1"}, Column("SELECT concat(Threat_TotalCount, ' ', Chest_TotalCount) FROM plugin_velraren_av_counts ORDER BY Threat_TotalCount"))
             Assert.Equal("2", Harness.Scalar("SELECT count(*) FROM plugin_velraren_av_threats"))
             Assert.Equal("1", Harness.Scalar("SELECT count(*) FROM plugin_velraren_av_chest"))
+            Assert.DoesNotContain("Command_Manager failed", h.Log)
+
+            ' The device's risk check is resolved; unloading during the next cycle lets it finish first.
+            h.Api.State("companies")(0)("devices")(0)("riskChecks") = New Newtonsoft.Json.Linq.JArray
+            Dim cycles As Integer = Regex.Matches(h.Log, "getting Chest Counts").Count
+            sync.Syncronize()
+            sync.Decommission()
+            Assert.Equal(cycles + 1, Regex.Matches(h.Log, "getting Chest Counts").Count)
+            Assert.Equal("0", Harness.Scalar("SELECT count(*) FROM plugin_velraren_risk_checks"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SlowCycleRunsOnceBetweenMinutes30And36()
+        Using h As New Harness()
+            h.Enable(1, "Harbor Dental")
+            Dim sync As LabTech.Interfaces.ISync2 = h.Host.Syncs2.Single()
+            Dim minute As Integer = Date.Now.Minute
+            For i As Integer = 1 To 2
+                sync.Syncronize()
+                ' Unloading waits for the cycle; loading again keeps the service's own state.
+                sync.Decommission()
+                sync.Initialize(h.Host)
+            Next
+            If minute <> Date.Now.Minute Then Return
+            Assert.Equal(If(minute >= 30 AndAlso minute <= 36, 1, 0), Regex.Matches(h.Log, "getting Company data").Count)
         End Using
     End Sub
 
@@ -35,14 +65,28 @@ Public Class SyncTests
         Using h As New Harness()
             Dim updater As LabTech.Interfaces.ISync = h.Host.Syncs.Single()
             updater.Syncronize()
-            Assert.True(Harness.WaitFor(Function() Harness.Scalar("SELECT Value FROM plugin_velraren_properties WHERE Name = 'PluginVersion'") = "1.0.0.4"))
-            Assert.Contains("Velraren now updating to version 1.0.0.4", h.Log)
+            ' An update still running keeps a second one from starting; unloading waits for it.
+            updater.Syncronize()
+            updater.Decommision()
+            updater.Initialize(h.Host)
+            Assert.Equal("1.0.0.4", Harness.Scalar("SELECT Value FROM plugin_velraren_properties WHERE Name = 'PluginVersion'"))
+            Assert.Equal(1, Regex.Matches(h.Log, "Velraren now updating to version 1.0.0.4").Count)
+
+            ' Versions compare part by part as numbers.
+            h.Api.State("update")("version") = "1.0.0.10"
+            updater.Syncronize()
+            Assert.True(Harness.WaitFor(Function() h.Log.Contains("Velraren now updating to version 1.0.0.10")))
 
             Harness.Exec("DELETE FROM plugin_velraren_properties WHERE Name = 'PluginVersion'")
             h.Api.State("update")("version") = "1.0.0.3"
             updater.Syncronize()
             Assert.True(Harness.WaitFor(Function() h.Log.Contains("Velraren is currently up to date")))
             Assert.Equal("", Harness.Scalar("SELECT Value FROM plugin_velraren_properties WHERE Name = 'PluginVersion'"))
+
+            ' An update server that can't be reached is logged, and the host goes on.
+            Harness.SetProperty("UpdateServer", "http://127.0.0.1:1")
+            updater.Syncronize()
+            Assert.True(Harness.WaitFor(Function() h.Log.Contains("Velraren auto upgrade failed")))
 
             Harness.SetProperty("AutoUpdate", "0")
             updater.Syncronize()
