@@ -31,7 +31,7 @@ Partial Public Class ClientConsole
    ''' </summary>
    Private Sub AgentStatus_uc_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         ' A count, not the value itself. DEBUG equals 1 only when exactly one row is set to '1',
-        ' so message boxes appear only in that case.
+        ' so the debug message boxes appear only in that case.
         DEBUG = myICC.GetSQL("SELECT count(Value) FROM plugin_velraren_properties WHERE `Name` = 'DEBUG' and `Value` = '1'")
         TESTAPI = myICC.GetSQL("SELECT count(Value) FROM plugin_velraren_properties WHERE `Name` = 'TESTAPI' and `Value` = '1'")
         Client_ID = If(myICC.GetSQL("SELECT Value FROM plugin_velraren_properties WHERE `Name` = 'ClientID'"), "")
