@@ -83,8 +83,11 @@ Public Class DeviceStatusForm
             End If
         Catch ex As Exception
             ' Any failure, including the token request, is appended after whatever text is already
-            ' shown. A window closed meanwhile has nothing to show it in.
-            If IsHandleCreated Then Invoke(New MethodInvoker(Sub() tbox_Terminal.Text += ex.Message))
+            ' shown. A window closed meanwhile can't show it, and nothing may escape this thread.
+            Try
+                Invoke(New MethodInvoker(Sub() tbox_Terminal.Text += ex.Message))
+            Catch exClosed As Exception
+            End Try
         End Try
     End Sub
 

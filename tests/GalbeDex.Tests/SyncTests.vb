@@ -35,6 +35,8 @@ Public Class SyncTests
 
             ' The device's risk check is resolved; unloading during the next cycle lets it finish first.
             h.Api.State("companies")(0)("devices")(0)("riskChecks") = New Newtonsoft.Json.Linq.JArray
+            sync.Decommission()
+            sync.Initialize(h.Host)
             Dim cycles As Integer = Regex.Matches(h.Log, "getting Chest Counts").Count
             sync.Syncronize()
             sync.Decommission()
