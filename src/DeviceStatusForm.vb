@@ -27,7 +27,7 @@ Public Class DeviceStatusForm
         myICC = objClient
         mDeviceID = DeviceID
     End Sub
-    Private Sub Analyzer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Analyzer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         Dim TestMe As Thread
         ' Counts matching rows, so DEBUG is 1 only when a DEBUG row with Value '1' exists, and 0
@@ -40,7 +40,8 @@ Public Class DeviceStatusForm
         MSPID = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'MSPID'")
         AuthorizationServer = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'AuthorizationServer'")
 
-        ' The portal calls block, so they run on their own thread and the form can show first.
+        ' The portal calls block, so they run on their own thread once the form is shown. Under Mono,
+        ' Load comes before the form knows its own thread, and an Invoke from there may run off it.
         ' IsBackground lets the process exit without waiting for the thread.
         TestMe = New Thread(AddressOf GetDeviceStatus)
         TestMe.IsBackground = True
