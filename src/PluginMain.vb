@@ -15,7 +15,7 @@ Public Class PluginMain
 
     ReadOnly Property Name() As String Implements IPlugin.Name
         Get
-            Return "GalbeDex"
+            Return PluginName
         End Get
     End Property
 
@@ -37,7 +37,7 @@ Public Class PluginMain
 
     ReadOnly Property Version() As Integer Implements IPlugin.Version
         Get
-            Return 1
+            Return mVersion
         End Get
     End Property
 
@@ -117,9 +117,7 @@ Public Class clsTabs
 
     ReadOnly Property Name() As String Implements ITabs.Name
         Get
-            ' The version 1 is written inline here and in the log messages. It is not read from
-            ' PluginMain.Version.
-            Return "GalbeDex Config v" & 1
+            Return "GalbeDex Config v" & mVersion
         End Get
     End Property
 
@@ -128,7 +126,7 @@ Public Class clsTabs
             Dim eRoot As TabPage = Nothing
             Return eRoot
         Catch ex As Exception
-            objHost.LogMessage("PluginVelraren Antivirus v" & 1 & " commited an error in " & ex.TargetSite.Name & " " & ex.Message)
+            objHost.LogMessage("PluginVelraren Antivirus v" & mVersion & " commited an error in " & ex.TargetSite.Name & " " & ex.Message)
             Return Nothing
         End Try
     End Function
@@ -156,7 +154,7 @@ Public Class clsTabs
                 AddHandler eRoot.ParentChanged, AddressOf OnTabLoad
                 Return eRoot
             Catch ex As Exception
-                objHost.LogMessage("PluginVelraren Antivirus v" & 1 & " commited an error in " & ex.TargetSite.Name & " " & ex.Message)
+                objHost.LogMessage("PluginVelraren Antivirus v" & mVersion & " commited an error in " & ex.TargetSite.Name & " " & ex.Message)
                 Return Nothing
             End Try
         Else
@@ -174,7 +172,7 @@ Public Class clsTabs
             Dim eRoot As TabPage = Nothing
             Return eRoot
         Catch ex As Exception
-            objHost.LogMessage("PluginVelraren Antivirus v" & 1 & " commited an error in " & ex.TargetSite.Name & " " & ex.Message)
+            objHost.LogMessage("PluginVelraren Antivirus v" & mVersion & " commited an error in " & ex.TargetSite.Name & " " & ex.Message)
             Return Nothing
         End Try
     End Function
@@ -188,7 +186,7 @@ Public Class clsTabs
             Dim eRoot As TabPage = Nothing
             Return eRoot
         Catch ex As Exception
-            objHost.LogMessage("PluginVelraren Antivirus v" & 1 & " commited an error in " & ex.TargetSite.Name & " " & ex.Message)
+            objHost.LogMessage("PluginVelraren Antivirus v" & mVersion & " commited an error in " & ex.TargetSite.Name & " " & ex.Message)
             Return Nothing
         End Try
     End Function

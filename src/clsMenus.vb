@@ -49,7 +49,7 @@ Public Class clsMenus
 
     Public ReadOnly Property Name() As String Implements IMenu.Name
         Get
-            Return "GalbeDex Menu v" & CDbl(1).ToString
+            Return "GalbeDex Menu v" & mVersion.ToString
         End Get
     End Property
 End Class

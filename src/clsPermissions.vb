@@ -89,7 +89,7 @@ Public Class clsPermissions
                 objHost.SetSQL(script)
             Else
                 Dim strSearch As String = objHost.GetSQL("SELECT ScriptNotes FROM lt_scripts where ScriptName = 'Velraren Business Maintenance'")
-                If Not If(strSearch, "").Contains("1.0.0.2") Then
+                If Not If(strSearch, "").Contains(ScriptVersion) Then
                     ' The DELETE removes every row with this ScriptName before the single insert,
                     ' so duplicate rows collapse to one. Both statements go to the host in one
                     ' SetSQL call.
@@ -139,8 +139,8 @@ Public Class clsPermissions
 
     Public ReadOnly Property Name() As String Implements IPermissions.Name
         Get
-            ' CDbl(1).ToString gives "1", so the name reads "GalbeDex Permissions v1".
-            Return "GalbeDex Permissions v" & CDbl(1).ToString
+            ' mVersion.ToString gives "1", so the name reads "GalbeDex Permissions v1".
+            Return "GalbeDex Permissions v" & mVersion.ToString
         End Get
     End Property
 End Class

@@ -63,11 +63,10 @@ Public Class UpdatePlugin
                 response.Close()
             End Using
 
-            Dim PluginVersion As String = "1.0.0.3"
-            m_Host.LogMessage("Current Velraren plugin version is (" & PluginVersion & ") and the available version is (" & ServerVersion & ")")
+            m_Host.LogMessage("Current Velraren plugin version is (" & curVersion & ") and the available version is (" & ServerVersion & ")")
 
             ' Compared part by part as numbers, so 1.0.0.10 is newer than 1.0.0.3.
-            If New Version(ServerVersion) > New Version(PluginVersion) Then
+            If New Version(ServerVersion) > New Version(curVersion) Then
                 Using response2 As Net.WebResponse = Net.WebRequest.Create(UpdateServer & "/api/Velraren-versioncheck.php?product=Velraren&install").GetResponse
                     Dim dataStream As IO.Stream = response2.GetResponseStream
                     Dim reader2 As New IO.StreamReader(dataStream)
