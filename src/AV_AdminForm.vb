@@ -34,7 +34,7 @@ Public Class AV_AdminForm
 
     End Sub
 
-    Private Sub Analyzer_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub AV_AdminForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' DEBUG holds a row count, so the debug message boxes appear only when exactly one DEBUG row
         ' has the value '1'; two such rows give 2 and keep them hidden.
         DEBUG = myICC.GetSQL("SELECT Count(Value) FROM plugin_velraren_properties WHERE `Name` = 'DEBUG' and `Value` = '1';")

@@ -29,7 +29,7 @@ Partial Public Class ClientConsole
    ''' Runs on every visibility change, hiding included. It reloads settings and dashboard counts,
    ''' then the grid.
    ''' </summary>
-   Private Sub AgentStatus_uc_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+   Private Sub ClientConsole_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         ' A count, not the value itself. DEBUG equals 1 only when exactly one row is set to '1',
         ' so the debug message boxes appear only in that case.
         DEBUG = myICC.GetSQL("SELECT count(Value) FROM plugin_velraren_properties WHERE `Name` = 'DEBUG' and `Value` = '1'")

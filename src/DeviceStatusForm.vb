@@ -27,7 +27,7 @@ Public Class DeviceStatusForm
         myICC = objClient
         mDeviceID = DeviceID
     End Sub
-    Private Sub Analyzer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub DeviceStatusForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
         Dim TestMe As Thread
         ' Counts matching rows, so DEBUG is 1 only when a DEBUG row with Value '1' exists, and 0

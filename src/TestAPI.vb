@@ -16,7 +16,7 @@ Partial Public Class TestAPI
     ''' Settings are read once, when the form loads. Editing plugin_velraren_properties while the form
     ''' is open has no effect until it is reopened.
     ''' </summary>
-    Private Sub Analyzer_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
+    Private Sub TestAPI_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
         ' The count is 0 unless a DEBUG row holds '1', so DEBUG ends up 0 or a positive count.
         DEBUG = myICC.GetSQL("SELECT Count(Value) FROM plugin_velraren_properties WHERE `Name` = 'DEBUG' and `Value` = '1';")
         Grant_Type = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'Grant_Type'")
@@ -46,7 +46,7 @@ Partial Public Class TestAPI
         End If
     End Sub
 
-    Private Sub btn_GetCompany_Click(sender As System.Object, e As System.EventArgs) Handles btn_GetMSP.Click
+    Private Sub btn_GetMSP_Click(sender As System.Object, e As System.EventArgs) Handles btn_GetMSP.Click
         tbox_Terminal.Text = "Starting..." & vbCrLf
         tbox_Terminal.Refresh()
         ' Each button requests its own fresh token. Access_Token is overwritten and not reused

@@ -25,7 +25,7 @@ Public Class VelrarenMainForm
         myICC2 = objClient
     End Sub
 
-    Private Sub Analyzer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub VelrarenMainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         SuperAdminID = myICC.GetSQL(String.Format("SELECT ClassID FROM userclasses Where Name = 'Super Admin'"))
         VelrarenID = myICC.GetSQL(String.Format("SELECT ClassID FROM userclasses Where Name = 'VelrarenBusiness'"))

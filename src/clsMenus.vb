@@ -16,7 +16,7 @@ Public Class clsMenus
     ''' Keeps a single window open. A form closed by the user is disposed after Show, so a new one
     ''' is created in that case.
     ''' </summary>
-    Public Sub ShowApprovalForm(sender As Object, e As EventArgs)
+    Public Sub ShowMainForm(sender As Object, e As EventArgs)
         If F IsNot Nothing AndAlso Not F.IsDisposed Then
             F.BringToFront()
             Return
@@ -29,8 +29,8 @@ Public Class clsMenus
     End Sub
 
     Public Function CreateViewMenu() As MenuItem() Implements IMenu.CreateViewMenu
-        ' Clicking this entry opens or focuses the window through ShowApprovalForm.
-        Return New MenuItem() {New MenuItem("Velraren Anitvirus", AddressOf ShowApprovalForm)}
+        ' Clicking this entry opens or focuses the window through ShowMainForm.
+        Return New MenuItem() {New MenuItem("Velraren Anitvirus", AddressOf ShowMainForm)}
     End Function
 
     Public Sub Decommision() Implements IMenu.Decommision
