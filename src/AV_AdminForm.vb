@@ -109,8 +109,8 @@ Public Class AV_AdminForm
                 dgv_Clients.EndEdit()
                 For Each row1 As DataGridViewRow In dgv_Clients.Rows
                     ' Cell 0 holds the console ClientID; the Velraren company ID is in cell 7.
-                    Dim Company_ID As String = row1.Cells.Item(0).Value.ToString()
-                    Dim Company_MSPName As String = row1.Cells.Item(3).Value.ToString()
+                    Dim clientID1 As String = row1.Cells.Item(0).Value.ToString()
+                    Dim CompanyName1 As String = row1.Cells.Item(3).Value.ToString()
                     ' Rows are added with False, so this cell always parses as "True" or "False".
                     Dim CheckBoxCheck As Boolean = Boolean.Parse(row1.Cells.Item(1).Value.ToString())
                     Dim VelrarenCompanyID As String = row1.Cells.Item(7).Value.ToString()
@@ -123,7 +123,7 @@ Public Class AV_AdminForm
                             If AccessToken.StartsWith("Failed") Then
                                 MessageBox.Show(AccessToken)
                             Else
-                                Dim results As String = myAPI.PostNewCompany(myICC, Company_ID, Company_MSPName, AccessToken, AutoInstallforServers, AutoInstallforWorkstations)
+                                Dim results As String = myAPI.PostNewCompany(myICC, clientID1, CompanyName1, AccessToken, AutoInstallforServers, AutoInstallforWorkstations)
                                 If Not results.Contains("Success") And DEBUG = 1 Then
                                     MessageBox.Show(results)
                                 End If
@@ -166,8 +166,8 @@ Public Class AV_AdminForm
         Try
             dgv_Clients.EndEdit()
             For Each row1 As DataGridViewRow In dgv_Clients.Rows
-                Dim Company_ID As String = row1.Cells.Item(0).Value.ToString()
-                Dim Company_MSPName As String = row1.Cells.Item(3).Value.ToString()
+                Dim clientID1 As String = row1.Cells.Item(0).Value.ToString()
+                Dim CompanyName1 As String = row1.Cells.Item(3).Value.ToString()
                 Dim CheckBoxCheck As Boolean = Boolean.Parse(row1.Cells.Item(1).Value.ToString())
                 Dim VelrarenCompanyID As String = row1.Cells.Item(7).Value.ToString()
                 If CheckBoxCheck = True Then
@@ -178,7 +178,7 @@ Public Class AV_AdminForm
                         If AccessToken.StartsWith("Failed") Then
                             MessageBox.Show(AccessToken)
                         Else
-                            Dim results As String = myAPI.DeleteAccount(myICC, Company_ID, VelrarenCompanyID, AccessToken)
+                            Dim results As String = myAPI.DeleteAccount(myICC, clientID1, VelrarenCompanyID, AccessToken)
                             If Not results.Contains("Success") And DEBUG = 1 Then
                                 MessageBox.Show(results)
                             End If

@@ -73,7 +73,7 @@ Partial Public Class ClientConsole
 
                 For i As Integer = 0 To dsComputers.Tables(0).Rows.Count - 1
                     ' Appending "" turns a DBNull field into an empty string instead of throwing.
-                    Dim devid As String = dsComputers.Tables(0).Rows(i)("ComputerID") & ""
+                    Dim compID As String = dsComputers.Tables(0).Rows(i)("ComputerID") & ""
                     Dim status As String = dsComputers.Tables(0).Rows(i)("Status") & ""
                     Dim health As String = dsComputers.Tables(0).Rows(i)("Health") & ""
                     Dim location As String = dsComputers.Tables(0).Rows(i)("Location") & ""
@@ -105,7 +105,7 @@ Partial Public Class ClientConsole
                     ' The array order must match the designer column order: ComputerID, Online,
                     ' Agent, LocationName, AV, Status, Health. The colouring below reads cells 5
                     ' and 6 by index.
-                    dgv_Velraren.Rows.Add(New Object() {devid, AgentOnline, agent, location, AVinstalledImage, status, health})
+                    dgv_Velraren.Rows.Add(New Object() {compID, AgentOnline, agent, location, AVinstalledImage, status, health})
                 Next
 
                 ' Lets apply some text formatting if need be.
@@ -155,12 +155,12 @@ Partial Public Class ClientConsole
         Panel_Settings.Visible = True
         ' Integer.Parse throws if the query returns no number. The boxes are only ever checked
         ' here, never unchecked, so an earlier visit's state carries over.
-        Dim value As Integer = Integer.Parse(myICC.GetSQL(String.Format("SELECT Count(*) FROM plugin_velraren_clients WHERE AutoInstallWorkstation = '1' and ClientID = '{0}'", ClientID)))
-        Dim value2 As Integer = Integer.Parse(myICC.GetSQL(String.Format("SELECT Count(*) FROM plugin_velraren_clients WHERE AutoInstallServers = '1' and ClientID = '{0}'", ClientID)))
-        If value = 1 Then
+        Dim AutoWorkstations As Integer = Integer.Parse(myICC.GetSQL(String.Format("SELECT Count(*) FROM plugin_velraren_clients WHERE AutoInstallWorkstation = '1' and ClientID = '{0}'", ClientID)))
+        Dim AutoServers As Integer = Integer.Parse(myICC.GetSQL(String.Format("SELECT Count(*) FROM plugin_velraren_clients WHERE AutoInstallServers = '1' and ClientID = '{0}'", ClientID)))
+        If AutoWorkstations = 1 Then
             cbox_AutoDeployWorkstations.Checked = True
         End If
-        If value2 = 1 Then
+        If AutoServers = 1 Then
             cbox_AutoDeployServers.Checked = True
         End If
     End Sub
@@ -189,12 +189,12 @@ Partial Public Class ClientConsole
     End Sub
     Private Sub AVScan_Click(sender As Object, e As EventArgs) Handles AgentMenuItem_Scan.Click
         dgv_Velraren.EndEdit() 'end edits
-        Dim value As DataGridViewRow
+        Dim row As DataGridViewRow
         ' One scheduled-script row is inserted per selected row. A failure on one row is caught,
         ' so the remaining rows are still processed.
-        For Each value In dgv_Velraren.SelectedRows
+        For Each row In dgv_Velraren.SelectedRows
             Try
-                Dim ComputerID As String = value.Cells(0).Value.ToString()
+                Dim ComputerID As String = row.Cells(0).Value.ToString()
                 ' The script id is looked up by name on every pass. A missing script makes Parse
                 ' throw, which skips that row and shows why.
                 Dim ScriptID As Integer = Integer.Parse(myICC.GetSQL("SELECT ScriptId FROM lt_scripts WHERE ScriptName = 'Velraren Business Maintenance'"))
@@ -210,10 +210,10 @@ Partial Public Class ClientConsole
     End Sub
     Private Sub AVUninstall_Click(sender As Object, e As EventArgs) Handles AgentMenuItem_Uninstall.Click
         dgv_Velraren.EndEdit() 'end edits
-        Dim value As DataGridViewRow
-        For Each value In dgv_Velraren.SelectedRows
+        Dim row As DataGridViewRow
+        For Each row In dgv_Velraren.SelectedRows
             Try
-                Dim ComputerID As String = value.Cells(0).Value.ToString()
+                Dim ComputerID As String = row.Cells(0).Value.ToString()
                 Dim ScriptID As Integer = Integer.Parse(myICC.GetSQL("SELECT ScriptId FROM lt_scripts WHERE ScriptName = 'Velraren Business Maintenance'"))
                 Dim IsScheduled As Boolean = False
 
@@ -230,9 +230,9 @@ Partial Public Class ClientConsole
         ' Installs are scheduled only when exactly one client row has a non-null installer URL.
         ' Otherwise nothing is queued, and a message says why.
         If CInt(myICC.GetSQL(String.Format("SELECT count(WinInstallerURL) FROM plugin_velraren_clients Where ClientID = '{0}' and WinInstallerURL IS NOT NULL;", ClientID))) = 1 Then
-            For Each value As DataGridViewRow In dgv_Velraren.SelectedRows
+            For Each row As DataGridViewRow In dgv_Velraren.SelectedRows
                 Try
-                    Dim ComputerID As String = value.Cells(0).Value.ToString()
+                    Dim ComputerID As String = row.Cells(0).Value.ToString()
                     Dim ScriptID As Integer = Integer.Parse(myICC.GetSQL("SELECT ScriptId FROM lt_scripts WHERE ScriptName = 'Velraren Business Maintenance'"))
                     Dim IsScheduled As Boolean = False
 

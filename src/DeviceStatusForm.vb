@@ -29,7 +29,7 @@ Public Class DeviceStatusForm
     End Sub
     Private Sub DeviceStatusForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
 
-        Dim TestMe As Thread
+        Dim StatusThread As Thread
         ' Counts matching rows, so DEBUG is 1 only when a DEBUG row with Value '1' exists, and 0
         ' otherwise.
         DEBUG = myICC.GetSQL("SELECT Count(Value) FROM plugin_velraren_properties WHERE `Name` = 'DEBUG' and `Value` = '1';")
@@ -43,9 +43,9 @@ Public Class DeviceStatusForm
         ' The portal calls block, so they run on their own thread once the form is shown. Under Mono,
         ' Load comes before the form knows its own thread, and an Invoke from there may run off it.
         ' IsBackground lets the process exit without waiting for the thread.
-        TestMe = New Thread(AddressOf GetDeviceStatus)
-        TestMe.IsBackground = True
-        TestMe.Start()
+        StatusThread = New Thread(AddressOf GetDeviceStatus)
+        StatusThread.IsBackground = True
+        StatusThread.Start()
 
     End Sub
     Private Sub GetDeviceStatus()
@@ -57,7 +57,7 @@ Public Class DeviceStatusForm
             If (Data.Tables(0).Rows.Count > 0) Then
                 ' Appending "" turns a DBNull column into an empty string instead of failing the
                 ' assignment.
-                Dim GroupID As String = Data.Tables(0).Rows(0).Item("Company_ID") & ""
+                Dim CompanyID As String = Data.Tables(0).Rows(0).Item("Company_ID") & ""
                 Dim ClientID As String = Data.Tables(0).Rows(0).Item("ClientID") & ""
                 Dim clientname As String = Data.Tables(0).Rows(0).Item("Company_Name") & ""
                 ' This runs on a worker thread, so the controls are changed on the form's own thread
@@ -75,11 +75,11 @@ Public Class DeviceStatusForm
                 ' Each reply is fetched on this thread and shown through Invoke, so the form paints
                 ' the progress line before the next blocking call.
                 Invoke(New MethodInvoker(Sub() tbox_Terminal.Text = "Retrieving Device Informaion from Velraren portal... "))
-                Dim Reply As String = myAPI.PostDeviceStatusByID(myICC, ClientID, GroupID, mDeviceID, Access_Token)
+                Dim Reply As String = myAPI.PostDeviceStatusByID(myICC, ClientID, CompanyID, mDeviceID, Access_Token)
                 Invoke(New MethodInvoker(Sub() tbox_Terminal.Text &= Reply & vbCrLf & "Retrieving AV Threats from Velraren portal... "))
-                Reply = myAPI.PostDeviceThreats(myICC, ClientID, GroupID, mDeviceID, Access_Token)
+                Reply = myAPI.PostDeviceThreats(myICC, ClientID, CompanyID, mDeviceID, Access_Token)
                 Invoke(New MethodInvoker(Sub() tbox_Terminal.Text &= Reply & vbCrLf & "Retrieving AV Chest from Velraren portal... "))
-                Reply = myAPI.PostDeviceChest(myICC, ClientID, GroupID, mDeviceID, Access_Token)
+                Reply = myAPI.PostDeviceChest(myICC, ClientID, CompanyID, mDeviceID, Access_Token)
                 Invoke(New MethodInvoker(Sub() tbox_Terminal.Text &= Reply))
             End If
         Catch ex As Exception

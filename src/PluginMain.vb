@@ -142,12 +142,12 @@ Public Class clsTabs
         If TotalCount = 1 Then
             Try
                 Dim eRoot As New TabPage("Velraren Business")
-                Dim ico As ClientConsole = New ClientConsole(ID, objHost)
-                eRoot.Controls.Add(ico)
+                Dim tabConsole As ClientConsole = New ClientConsole(ID, objHost)
+                eRoot.Controls.Add(tabConsole)
                 ' Fill makes the console take the whole page and resize with it.
-                ico.Dock = DockStyle.Fill
-                ico.BringToFront()
-                ico.Text = "Velraren Business"
+                tabConsole.Dock = DockStyle.Fill
+                tabConsole.BringToFront()
+                tabConsole.Text = "Velraren Business"
                 ' The page has no TabControl yet, so the icon is parked in Tag. OnTabLoad moves it
                 ' into the control's ImageList once the page is attached.
                 eRoot.Tag = My.Resources.icon

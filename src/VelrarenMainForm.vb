@@ -247,11 +247,11 @@ Public Class VelrarenMainForm
             End If
 
             'check if account info is returned
-            Dim amputation As String = MyAPI.GetMSPAccount(myICC, Access_Resp)
+            Dim AccountResp As String = MyAPI.GetMSPAccount(myICC, Access_Resp)
 
             'check if account returned
-            If DEBUG = 1 And amputation.StartsWith("Failed") Then
-                MessageBox.Show(amputation)
+            If DEBUG = 1 And AccountResp.StartsWith("Failed") Then
+                MessageBox.Show(AccountResp)
             End If
 
         Catch ex As Exception
@@ -266,8 +266,8 @@ Public Class VelrarenMainForm
     End Sub
 
     Private Sub btn_TestAPI_Click(sender As Object, e As EventArgs) Handles btn_TestAPI.Click
-        Dim ddsTest As TestAPI = New TestAPI(myICC)
-        ddsTest.ShowDialog()
+        Dim TestApiForm As TestAPI = New TestAPI(myICC)
+        TestApiForm.ShowDialog()
     End Sub
 
     ''' <summary>
