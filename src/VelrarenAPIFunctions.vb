@@ -68,8 +68,8 @@ Public Class VelrarenAPIFunctions
             If ServerResponse = "0" Then
                 Return "Failed Login"
             ElseIf ServerResponse.Contains("version") = True Then
-                Dim myInstallerData As List(Of JToken) = JObject.Parse(ServerResponse).Children.ToList
-                For Each myItem As JProperty In myInstallerData
+                Dim myResponseData As List(Of JToken) = JObject.Parse(ServerResponse).Children.ToList
+                For Each myItem As JProperty In myResponseData
                     myItem.CreateReader()
                     Select Case myItem.Name
                         Case "id"
@@ -268,8 +268,8 @@ Public Class VelrarenAPIFunctions
             ' that lacks a field keeps the previous company's value, and each company overwrites
             ' the same property rows, so the last one processed wins.
             For Each obj As JObject In objects
-                Dim myInstallerData As List(Of JToken) = obj.Children.ToList()
-                For Each myItem As JProperty In myInstallerData
+                Dim myAccountData As List(Of JToken) = obj.Children.ToList()
+                For Each myItem As JProperty In myAccountData
                     myItem.CreateReader()
                     Select Case myItem.Name
                         Case "companyType"
@@ -396,8 +396,8 @@ Public Class VelrarenAPIFunctions
                 Return "Failed Logon"
             Else
                 returnResponse = ServerResponse
-                Dim myInstallerData As List(Of JToken) = JObject.Parse(returnResponse).Children.ToList
-                For Each myItem As JProperty In myInstallerData
+                Dim myResponseData As List(Of JToken) = JObject.Parse(returnResponse).Children.ToList
+                For Each myItem As JProperty In myResponseData
                     myItem.CreateReader()
                     Select Case myItem.Name
                         Case "access_token"
@@ -463,7 +463,7 @@ Public Class VelrarenAPIFunctions
                 ' carry over from one company to the next.
                 For Each obj As JObject In objects
                     ''' Loop Each Full Company Account
-                    Dim myInstallerData As List(Of JToken) = obj.Children.ToList()
+                    Dim myAccountData As List(Of JToken) = obj.Children.ToList()
                     Dim companyID As String = ""
                     Dim directAccount As String = ""
                     Dim created As String = ""
@@ -471,7 +471,7 @@ Public Class VelrarenAPIFunctions
                     Dim safe As String = ""
                     Dim warning As String = ""
                     Dim severe As String = ""
-                    For Each myItem As JProperty In myInstallerData
+                    For Each myItem As JProperty In myAccountData
                         Select Case myItem.Name
                             Case "company"
                                 ''' Loop Each Company Account for infor needed
@@ -570,8 +570,8 @@ Public Class VelrarenAPIFunctions
                 ' Parse errors anywhere in the device list are swallowed here. Devices processed
                 ' before the error stay updated, and LastUpdate is still stamped below.
                 Try
-                    Dim myInstallerData As List(Of JToken) = JObject.Parse(ServerResponse).Children.ToList
-                    For Each myItem As JProperty In myInstallerData
+                    Dim myResponseData As List(Of JToken) = JObject.Parse(ServerResponse).Children.ToList
+                    For Each myItem As JProperty In myResponseData
                         myItem.CreateReader()
                         Select Case myItem.Name
                             Case "data"
@@ -777,8 +777,8 @@ Public Class VelrarenAPIFunctions
                 Return "Failed Logon"
             End If
             If ServerResponse.Contains("data") Then
-                Dim myInstallerData As List(Of JToken) = JObject.Parse(ServerResponse).Children.ToList
-                For Each myItem As JProperty In myInstallerData
+                Dim myResponseData As List(Of JToken) = JObject.Parse(ServerResponse).Children.ToList
+                For Each myItem As JProperty In myResponseData
                     myItem.CreateReader()
                     Select Case myItem.Name
                         Case "data"
@@ -793,23 +793,23 @@ Public Class VelrarenAPIFunctions
                                 Dim infectionType As String = ""
                                 Dim detectionSource As String = ""
                                 Dim actionType As String = ""
-                                For Each myDevice As JProperty In myThreatData
-                                    myDevice.CreateReader()
-                                    Select Case myDevice.Name
+                                For Each myThreat As JProperty In myThreatData
+                                    myThreat.CreateReader()
+                                    Select Case myThreat.Name
                                         Case "id"
-                                            ThreatID = myDevice.Value.ToString
+                                            ThreatID = myThreat.Value.ToString
                                         Case "fileName"
-                                            fileName = myDevice.Value.ToString
+                                            fileName = myThreat.Value.ToString
                                         Case "threatName"
-                                            threatName = myDevice.Value.ToString
+                                            threatName = myThreat.Value.ToString
                                         Case "detectionTime"
-                                            detectionTime = myDevice.Value.ToString
+                                            detectionTime = myThreat.Value.ToString
                                         Case "infectionType"
-                                            infectionType = myDevice.Value.ToString
+                                            infectionType = myThreat.Value.ToString
                                         Case "detectionSource"
-                                            detectionSource = myDevice.Value.ToString
+                                            detectionSource = myThreat.Value.ToString
                                         Case "actionType"
-                                            actionType = myDevice.Value.ToString
+                                            actionType = myThreat.Value.ToString
                                     End Select
                                 Next
                                 ' INSERT IGNORE keeps the first stored copy of a threat on a key
@@ -895,8 +895,8 @@ Public Class VelrarenAPIFunctions
                 Return "Failed Logon"
             End If
             If ServerResponse.Contains("data") Then
-                Dim myInstallerData As List(Of JToken) = JObject.Parse(ServerResponse).Children.ToList
-                For Each myItem As JProperty In myInstallerData
+                Dim myResponseData As List(Of JToken) = JObject.Parse(ServerResponse).Children.ToList
+                For Each myItem As JProperty In myResponseData
                     myItem.CreateReader()
                     Select Case myItem.Name
                         Case "data"
@@ -911,23 +911,23 @@ Public Class VelrarenAPIFunctions
                                 Dim status As String = ""
                                 Dim statusChangedTime As String = ""
                                 Dim location As String = ""
-                                For Each myDevice As JProperty In myChestData
-                                    myDevice.CreateReader()
-                                    Select Case myDevice.Name
+                                For Each myChestItem As JProperty In myChestData
+                                    myChestItem.CreateReader()
+                                    Select Case myChestItem.Name
                                         Case "id"
-                                            ThreatID = myDevice.Value.ToString
+                                            ThreatID = myChestItem.Value.ToString
                                         Case "fileName"
-                                            fileName = myDevice.Value.ToString
+                                            fileName = myChestItem.Value.ToString
                                         Case "location"
-                                            location = myDevice.Value.ToString
+                                            location = myChestItem.Value.ToString
                                         Case "threatName"
-                                            threatName = myDevice.Value.ToString
+                                            threatName = myChestItem.Value.ToString
                                         Case "addedTime"
-                                            addedTime = myDevice.Value.ToString
+                                            addedTime = myChestItem.Value.ToString
                                         Case "status"
-                                            status = myDevice.Value.ToString
+                                            status = myChestItem.Value.ToString
                                         Case "statusChangedTime"
-                                            statusChangedTime = myDevice.Value.ToString
+                                            statusChangedTime = myChestItem.Value.ToString
                                     End Select
                                 Next
                                 ' On a key conflict, only Status and StatusChangedTime are
