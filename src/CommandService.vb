@@ -189,7 +189,7 @@ Public Class CommandService
 
                 ' All new computers go into one multi-row INSERT. IGNORE makes MySQL skip rows
                 ' that collide with an existing key instead of failing the whole batch.
-                Dim sqlCmd As String = String.Format("INSERT IGNORE INTO plugin_velraren_agents (ComputerID,Name,CompanyID,ClientID) VALUES ")
+                Dim sqlCmd As String = "INSERT IGNORE INTO plugin_velraren_agents (ComputerID,Name,CompanyID,ClientID) VALUES "
                 myICC.LogMessage("Velraren Maintenace New Agent Check Started. ")
                 For i As Integer = 0 To ds.Tables(0).Rows.Count - 1
                     ' Concatenating with "" turns a DBNull column into an empty string instead of
@@ -234,7 +234,7 @@ Public Class CommandService
             If ds.Tables(0).Rows.Count > 0 Then
 
 
-                Dim sqlCmd As String = String.Format("INSERT IGNORE INTO plugin_velraren_agents (ComputerID,Name,CompanyID,ClientID) VALUES ")
+                Dim sqlCmd As String = "INSERT IGNORE INTO plugin_velraren_agents (ComputerID,Name,CompanyID,ClientID) VALUES "
                 myICC.LogMessage("Velraren Maintenace New Agent Check Started. ")
                 For i As Integer = 0 To ds.Tables(0).Rows.Count - 1
                     Dim ComputerID As String = ds.Tables(0).Rows(i).Item("ComputerID") & ""
@@ -274,7 +274,7 @@ Public Class CommandService
 
             ' Up to three companies are read, but only the first row is used. Each cycle requests
             ' installers for one company, and the rest wait for later cycles.
-            Dim SQL As String = String.Format("SELECT Company_ID, Company_Name FROM plugin_velraren_clients Where WinInstallerURL IS NULL LIMIT 3;")
+            Dim SQL As String = "SELECT Company_ID, Company_Name FROM plugin_velraren_clients Where WinInstallerURL IS NULL LIMIT 3;"
 
             ' Only ClientID and AuthorizationServer are checked before calling the service. An
             ' empty secret, scope or grant type is still sent.
@@ -332,7 +332,7 @@ Public Class CommandService
 
             ' Sorting by oldest LastUpdate and taking three gives a rotation: each cycle refreshes
             ' the three least recently updated companies.
-            Dim SQL As String = String.Format("SELECT ClientID, Company_ID, Company_Name FROM plugin_velraren_clients ORDER BY LastUpdate ASC LIMIT 3;")
+            Dim SQL As String = "SELECT ClientID, Company_ID, Company_Name FROM plugin_velraren_clients ORDER BY LastUpdate ASC LIMIT 3;"
 
             If Client_Id = "" Then
                 myICC.LogMessage("Failed - Missing Client_ID property")
@@ -388,7 +388,7 @@ Public Class CommandService
                 Exit Sub
             End If
 
-            myICC.LogMessage(String.Format("Velraren Maintenance getting Company data"))
+            myICC.LogMessage("Velraren Maintenance getting Company data")
             Dim AccessToken As String = myAPI.PostNewAccessToken(Client_Id, Secret_Key, Auth_Server, Access_Type, Scope)
             Dim CompanyReply As String = myAPI.GetCompanyOverview(myICC, AccessToken)
             If Not CompanyReply.Contains("Success") Then
@@ -422,12 +422,12 @@ Public Class CommandService
                 Exit Sub
             End If
 
-            myICC.LogMessage(String.Format("Velraren Maintenance getting Virus Counts"))
+            myICC.LogMessage("Velraren Maintenance getting Virus Counts")
             Dim AccessToken As String = myAPI.PostNewAccessToken(Client_Id, Secret_Key, Auth_Server, Access_Type, Scope)
 
             ' The DeviceID filter drops the unmatched rows the LEFT JOIN would add, so there is
             ' one row per agent with a DeviceID, and one API call per row.
-            Dim SQL As String = String.Format("SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;")
+            Dim SQL As String = "SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;"
             Dim ds As DataSet = myICC.GetDataSet(SQL)
 
             If ds.Tables(0).Rows.Count > 0 Then
@@ -472,12 +472,12 @@ Public Class CommandService
                 Exit Sub
             End If
 
-            myICC.LogMessage(String.Format("Velraren Maintenance getting Chest Counts"))
+            myICC.LogMessage("Velraren Maintenance getting Chest Counts")
             Dim AccessToken As String = myAPI.PostNewAccessToken(Client_Id, Secret_Key, Auth_Server, Access_Type, Scope)
 
             ' This is the same device list as GetVirusCounts, so both methods make one call per
             ' agent that has a DeviceID.
-            Dim SQL As String = String.Format("SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;")
+            Dim SQL As String = "SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;"
             Dim ds As DataSet = myICC.GetDataSet(SQL)
 
             If ds.Tables(0).Rows.Count > 0 Then

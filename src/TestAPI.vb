@@ -65,7 +65,7 @@ Partial Public Class TestAPI
         tbox_Terminal.Refresh()
         ' Sorting by LastUpdate ascending with LIMIT 1 picks only the least recently updated
         ' client.
-        Dim strSQL As String = String.Format("SELECT ClientID, Company_ID, Company_Name FROM plugin_velraren_clients ORDER BY LastUpdate ASC LIMIT 1;")
+        Dim strSQL As String = "SELECT ClientID, Company_ID, Company_Name FROM plugin_velraren_clients ORDER BY LastUpdate ASC LIMIT 1;"
         ' These checks return before any database or service call. ClientSecret, Grant_Type and
         ' Scope are not checked.
         If Client_ID = "" Then
@@ -98,7 +98,7 @@ Partial Public Class TestAPI
         tbox_Terminal.Text = "Starting..." & vbCrLf
         tbox_Terminal.Refresh()
         ' LIMIT 1 with no ORDER BY takes whichever client row the database returns first.
-        Dim strSQL As String = String.Format("SELECT Company_ID, Company_Name FROM plugin_velraren_clients LIMIT 1;")
+        Dim strSQL As String = "SELECT Company_ID, Company_Name FROM plugin_velraren_clients LIMIT 1;"
         If Client_ID = "" Then
             ' Unlike the devices handler, messages here are appended after "Starting..." rather
             ' than replacing it.
@@ -136,7 +136,7 @@ Partial Public Class TestAPI
 
         ' The WHERE on a.DeviceID makes the LEFT JOIN behave as an inner join, so only clients
         ' with at least one agent appear. Only the first row is used.
-        Dim strSQL As String = String.Format("SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;")
+        Dim strSQL As String = "SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;"
         Dim strClientID As String = ""
         Dim strCompany_ID As String = ""
         Dim strCompany_Name As String = ""
@@ -165,7 +165,7 @@ Partial Public Class TestAPI
 
         ' Same query as the threats handler, so this runs against the same first client and device
         ' pair.
-        Dim strSQL As String = String.Format("SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;")
+        Dim strSQL As String = "SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;"
         Dim strClientID As String = ""
         Dim strCompany_ID As String = ""
         Dim strCompany_Name As String = ""

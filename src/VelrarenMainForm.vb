@@ -27,8 +27,8 @@ Public Class VelrarenMainForm
 
     Private Sub VelrarenMainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        SuperAdminID = myICC.GetSQL(String.Format("SELECT ClassID FROM userclasses Where Name = 'Super Admin'"))
-        VelrarenID = myICC.GetSQL(String.Format("SELECT ClassID FROM userclasses Where Name = 'VelrarenBusiness'"))
+        SuperAdminID = myICC.GetSQL("SELECT ClassID FROM userclasses Where Name = 'Super Admin'")
+        VelrarenID = myICC.GetSQL("SELECT ClassID FROM userclasses Where Name = 'VelrarenBusiness'")
         ' Access needs the user to be in the Super Admin or VelrarenBusiness user class, looked up
         ' by name. Otherwise the form closes while it is still loading.
         If myICC2.UserClasses.Contains(SuperAdminID) Or myICC2.UserClasses.Contains(VelrarenID) Then
