@@ -4,7 +4,6 @@ Imports LabTech.Interfaces
 Imports Newtonsoft.Json
 Imports System.Web
 Imports System.Data.SqlClient
-Imports System.Drawing.Imaging
 
 #End Region
 
@@ -167,7 +166,6 @@ Public Class AV_AdminForm
             dgv_Clients.EndEdit()
             For Each row1 As DataGridViewRow In dgv_Clients.Rows
                 Dim clientID1 As String = row1.Cells.Item(0).Value.ToString()
-                Dim CompanyName1 As String = row1.Cells.Item(3).Value.ToString()
                 Dim CheckBoxCheck As Boolean = Boolean.Parse(row1.Cells.Item(1).Value.ToString())
                 Dim VelrarenCompanyID As String = row1.Cells.Item(7).Value.ToString()
                 If CheckBoxCheck = True Then
@@ -205,13 +203,7 @@ Public Class AV_AdminForm
 #Region "Loading Label Spinners"
     'https://www.codeproject.com/Articles/489739/Loading-gif-and-to-show-progress-bar-at-the-time-a
     Private Sub setGears()
-        Dim bmp As Image = My.Resources.loader
-        Dim frameDimensions As FrameDimension
-        If ImageAnimator.CanAnimate(bmp) Then
-            frameDimensions = New FrameDimension(bmp.FrameDimensionsList(0))
-            Dim frameCount As Integer = bmp.GetFrameCount(frameDimensions)
-        End If
-        pbox_Gears.Image = bmp
+        pbox_Gears.Image = My.Resources.loader
         ' The spinner stays hidden until a button click shows it.
         pbox_Gears.Visible = False
     End Sub

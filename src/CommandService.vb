@@ -269,7 +269,6 @@ Public Class CommandService
             Dim Scope As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'Scope'") & ""
             Dim Client_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientID'") & ""
             Dim Secret_Key As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientSecret'") & ""
-            Dim Msp_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'MSPID'") & ""
             Dim Auth_Server As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'AuthorizationServer'") & ""
 
             ' Up to three companies are read, but only the first row is used. Each cycle requests
@@ -327,7 +326,6 @@ Public Class CommandService
             Dim Scope As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'Scope'") & ""
             Dim Client_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientID'") & ""
             Dim Secret_Key As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientSecret'") & ""
-            Dim Msp_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'MSPID'") & ""
             Dim Auth_Server As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'AuthorizationServer'") & ""
 
             ' Sorting by oldest LastUpdate and taking three gives a rotation: each cycle refreshes
@@ -376,7 +374,6 @@ Public Class CommandService
             Dim Scope As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'Scope'") & ""
             Dim Client_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientID'") & ""
             Dim Secret_Key As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientSecret'") & ""
-            Dim Msp_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'MSPID'") & ""
             Dim Auth_Server As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'AuthorizationServer'") & ""
 
             If Client_Id = "" Then
@@ -410,7 +407,6 @@ Public Class CommandService
             Dim Scope As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'Scope'") & ""
             Dim Client_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientID'") & ""
             Dim Secret_Key As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientSecret'") & ""
-            Dim Msp_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'MSPID'") & ""
             Dim Auth_Server As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'AuthorizationServer'") & ""
 
             If Client_Id = "" Then
@@ -434,8 +430,6 @@ Public Class CommandService
                 For i As Integer = 0 To ds.Tables(0).Rows.Count - 1
                     Dim CompanyID As String = ds.Tables(0).Rows(i).Item("Company_ID") & ""
                     Dim ClientID As String = ds.Tables(0).Rows(i).Item("ClientID") & ""
-                    Dim CompanyName As String = ds.Tables(0).Rows(i).Item("Company_Name") & ""
-                    Dim VirusStatus As String = ds.Tables(0).Rows(i).Item("Health") & ""
                     Dim DeviceID As String = ds.Tables(0).Rows(i).Item("DeviceID") & ""
                     ' Every device call reuses the single token obtained before the query.
                     Dim VirusCountReply As String = myAPI.PostDeviceThreats(myICC, ClientID, CompanyID, DeviceID, AccessToken)
@@ -460,7 +454,6 @@ Public Class CommandService
             Dim Scope As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'Scope'") & ""
             Dim Client_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientID'") & ""
             Dim Secret_Key As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'ClientSecret'") & ""
-            Dim Msp_Id As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'MSPID'") & ""
             Dim Auth_Server As String = myICC.GetSQL("SELECT `Value` FROM plugin_velraren_properties WHERE `Name` = 'AuthorizationServer'") & ""
 
             If Client_Id = "" Then
@@ -484,8 +477,6 @@ Public Class CommandService
                 For i As Integer = 0 To ds.Tables(0).Rows.Count - 1
                     Dim CompanyID As String = ds.Tables(0).Rows(i).Item("Company_ID") & ""
                     Dim ClientID As String = ds.Tables(0).Rows(i).Item("ClientID") & ""
-                    Dim CompanyName As String = ds.Tables(0).Rows(i).Item("Company_Name") & ""
-                    Dim VirusStatus As String = ds.Tables(0).Rows(i).Item("Health") & ""
                     Dim DeviceID As String = ds.Tables(0).Rows(i).Item("DeviceID") & ""
                     Dim ChestCountReply As String = myAPI.PostDeviceChest(myICC, ClientID, CompanyID, DeviceID, AccessToken)
                     If Not ChestCountReply.Contains("Success") Then

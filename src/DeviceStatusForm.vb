@@ -59,7 +59,6 @@ Public Class DeviceStatusForm
                 ' assignment.
                 Dim CompanyID As String = Data.Tables(0).Rows(0).Item("Company_ID") & ""
                 Dim ClientID As String = Data.Tables(0).Rows(0).Item("ClientID") & ""
-                Dim clientname As String = Data.Tables(0).Rows(0).Item("Company_Name") & ""
                 ' This runs on a worker thread, so the controls are changed on the form's own thread
                 ' through Invoke.
                 Invoke(New MethodInvoker(Sub()

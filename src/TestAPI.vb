@@ -139,15 +139,11 @@ Partial Public Class TestAPI
         Dim strSQL As String = "SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;"
         Dim strClientID As String = ""
         Dim strCompany_ID As String = ""
-        Dim strCompany_Name As String = ""
-        Dim strHealth As String = ""
         Dim strDeviceID As String = ""
         Dim dtData As DataSet = myICC.GetDataSet(strSQL)
         If dtData.Tables(0).Rows.Count > 0 Then
             strCompany_ID = dtData.Tables(0).Rows(0).Item("Company_ID") & ""
             strClientID = dtData.Tables(0).Rows(0).Item("ClientID") & ""
-            strCompany_Name = dtData.Tables(0).Rows(0).Item("Company_Name") & ""
-            strHealth = dtData.Tables(0).Rows(0).Item("Health") & ""
             strDeviceID = dtData.Tables(0).Rows(0).Item("DeviceID") & ""
 
             ' Repaints before the token and threat calls block the UI thread.
@@ -168,15 +164,11 @@ Partial Public Class TestAPI
         Dim strSQL As String = "SELECT C.ClientID,c.Company_ID, c.Company_Name, a.DeviceID, health FROM plugin_velraren_clients c LEFT JOIN plugin_velraren_agents a ON a.CompanyID = c.Company_ID WHERE a.DeviceID is NOT NULL;"
         Dim strClientID As String = ""
         Dim strCompany_ID As String = ""
-        Dim strCompany_Name As String = ""
-        Dim strHealth As String = ""
         Dim strDeviceID As String = ""
         Dim dtData As DataSet = myICC.GetDataSet(strSQL)
         If dtData.Tables(0).Rows.Count > 0 Then
             strCompany_ID = dtData.Tables(0).Rows(0).Item("Company_ID") & ""
             strClientID = dtData.Tables(0).Rows(0).Item("ClientID") & ""
-            strCompany_Name = dtData.Tables(0).Rows(0).Item("Company_Name") & ""
-            strHealth = dtData.Tables(0).Rows(0).Item("Health") & ""
             strDeviceID = dtData.Tables(0).Rows(0).Item("DeviceID") & ""
 
             tbox_Terminal.Refresh()

@@ -225,10 +225,6 @@ Public Class VelrarenAPIFunctions
 
     'https://developer.velraren.com/docs/managed-workplace/api/public_get_multitenancy_company_list/
     Function GetMSPAccount(myICC As LabTech.Interfaces.IControlCenter, ByRef Access_Token As String)
-#Region "Debug"
-        ' The count returned by this query is not stored or used.
-        myICC.GetSQL("SELECT count(Value) FROM plugin_velraren_properties WHERE `Name` = 'DEBUG' and `Value` = '1'")
-#End Region
         Try
             Dim CompanyType, MSPID, MSPName, Role, DataCenterAddress As String
             CompanyType = ""

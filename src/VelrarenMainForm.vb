@@ -182,8 +182,6 @@ Public Class VelrarenMainForm
     End Sub
 
     Private Sub Btn_OnlinePortal_Click(sender As Object, e As EventArgs) Handles btn_OnlinePortal.Click
-        myICC.GetSQL("SELECT Value FROM plugin_velraren_properties WHERE `Name` = 'WebPortalUser'")
-        myICC.GetSQL("SELECT Value FROM plugin_velraren_properties WHERE `Name` = 'WebPortalPass'")
         Dim WebPortalURL As String = (If(myICC.GetSQL("SELECT Value FROM plugin_velraren_properties WHERE `Name` = 'WebPortalURL'"), ""))
         System.Diagnostics.Process.Start(String.Format("{0}/#dashboard/overview", WebPortalURL))
     End Sub
