@@ -1,9 +1,6 @@
 #Region "Imports"
 
 Imports LabTech.Interfaces
-Imports Newtonsoft.Json
-Imports System.Web
-Imports System.Data.SqlClient
 
 #End Region
 

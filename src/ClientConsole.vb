@@ -1,4 +1,3 @@
-Imports System.ComponentModel
 Partial Public Class ClientConsole
 
     Private ClientID As String = ""

@@ -1,7 +1,5 @@
 Imports LabTech.Interfaces
 Imports System.Threading
-Imports Newtonsoft.Json
-Imports System.Data.SqlClient
 
 Public Class CommandService
     Implements LabTech.Interfaces.ISync2

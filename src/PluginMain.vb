@@ -1,6 +1,4 @@
 Imports LabTech.Interfaces
-Imports System.Windows.Forms.Control
-Imports System.Threading
 
 ''' <summary>
 ''' Plugin entry the host loads. Every member returns a fixed value or stores what the host sets.

@@ -1,4 +1,3 @@
-Imports Newtonsoft.Json
 Imports LabTech.Interfaces
 
 Public Class VelrarenMainForm

@@ -1,7 +1,3 @@
-Imports Newtonsoft.Json
-Imports Newtonsoft.Json.Linq
-
-
 Public Class UpdatePlugin
     Implements LabTech.Interfaces.ISync
 
