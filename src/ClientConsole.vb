@@ -55,7 +55,6 @@ Partial Public Class ClientConsole
             lbl_VirusesQuarntined.Text = VirusesQuarntined
         End If
     LoadDevices()
-        Return
     End Sub
 
     Private Sub LoadDevices()
@@ -130,7 +129,6 @@ Partial Public Class ClientConsole
                 End If
             End Try
         End If
-        Return
     End Sub
     Private Sub Btn_DashBoard_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_DashBoard.Click
         Panel_Dashboard.Visible = True
@@ -256,7 +254,6 @@ Partial Public Class ClientConsole
         If DeviceID <> "" Then
             Dim form As DeviceStatusForm = New DeviceStatusForm(myICC,DeviceID)
             form.ShowDialog()
-            Return
         Else
             If DEBUG = 1 Then
                 MessageBox.Show("No Device ID")

@@ -343,7 +343,7 @@ Public Class ServerScriptFunction_GetInstallerArgs
                 Return String.Format("Failed - Missing  Arguments [{0}]", InstallArgs)
             End If
 
-            Return String.Format("{0}", InstallArgs)
+            Return InstallArgs
 
         Catch ex As Exception
             ' Errors are returned as text, not thrown. Callers can only tell a failure from real

@@ -71,7 +71,7 @@ Public Class ServerScriptFunction_InstallAV
             If minstallerURL = "" Then
                 Return String.Format("Failed - Missing Installer URL [{0}] ", minstallerURL)
             Else
-                Return String.Format("{0}", minstallerURL)
+                Return minstallerURL
             End If
         Catch ex As Exception
             Return "Velraren Get Installer URL Failed with -> " & ex.Message
