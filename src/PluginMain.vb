@@ -86,10 +86,9 @@ Public Class PluginMain
     End Property
 #End Region
 
-
-#Region "GalbeDex Tabs"
 End Class
 
+#Region "GalbeDex Tabs"
 ''' <summary>
 ''' Supplies the plugin's tabs. Only ClientInit ever returns a page; Nothing means no tab for that
 ''' view.
