@@ -38,11 +38,11 @@ Partial Public Class TestAPI
         tbox_Terminal.Refresh()
         ' PostNewAccessToken returns either the token or text beginning with "Failed", so the
         ' prefix decides the message.
-        Dim AT = myAPI.PostNewAccessToken(Client_ID, ClientSecret, AuthorizationServer, Grant_Type, Scope)
-        If AT.StartsWith("Failed") Then
-            tbox_Terminal.Text = "Failed to get token -> " & AT
+        Dim Token = myAPI.PostNewAccessToken(Client_ID, ClientSecret, AuthorizationServer, Grant_Type, Scope)
+        If Token.StartsWith("Failed") Then
+            tbox_Terminal.Text = "Failed to get token -> " & Token
         Else
-            tbox_Terminal.Text = "Got token -> " & AT
+            tbox_Terminal.Text = "Got token -> " & Token
         End If
     End Sub
 

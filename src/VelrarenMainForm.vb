@@ -287,9 +287,9 @@ Public Class VelrarenMainForm
     End Sub
 
     Private Sub ClientConsole_Click(sender As Object, e As EventArgs) Handles AgentMenuItem_ClientConsole.Click
-        Dim cellIndex As Integer = dgv_Velraren.CurrentRow.Index
+        Dim rowIndex As Integer = dgv_Velraren.CurrentRow.Index
         ' Column 8 is the hidden ClientID. Only the current row is used, not every selected row.
-        Dim rowValue As String = String.Format(dgv_Velraren.Item(8, cellIndex).Value)
+        Dim rowValue As String = String.Format(dgv_Velraren.Item(8, rowIndex).Value)
         ' Opening screens needs IControlCenter4. If the host does not provide it, the click does
         ' nothing.
         Dim myICC4 As IControlCenter4 = TryCast(myICC, IControlCenter4)
@@ -299,9 +299,9 @@ Public Class VelrarenMainForm
     End Sub
 
     Private Sub AgentConsole_Click(sender As Object, e As EventArgs) Handles AgentMenuItem_Console.Click
-        Dim cellIndex As Integer = dgv_Velraren.CurrentRow.Index
+        Dim rowIndex As Integer = dgv_Velraren.CurrentRow.Index
         ' Column 0 is the hidden ComputerID.
-        Dim rowValue As String = String.Format(dgv_Velraren.Item(0, cellIndex).Value)
+        Dim rowValue As String = String.Format(dgv_Velraren.Item(0, rowIndex).Value)
         Dim myICC4 As IControlCenter4 = TryCast(myICC, IControlCenter4)
         If myICC4 IsNot Nothing Then
             myICC4.OpenComputerScreen(CType(rowValue, Int32))
@@ -351,8 +351,8 @@ Public Class VelrarenMainForm
     End Sub
 
     Private Sub getAgentStatus(sender As Object, e As EventArgs) Handles AgentMenuItem_ViewStatus.Click
-        Dim cellIndex As Integer = dgv_Velraren.CurrentRow.Index
-        Dim rowValue As String = String.Format(dgv_Velraren.Item(0, cellIndex).Value)
+        Dim rowIndex As Integer = dgv_Velraren.CurrentRow.Index
+        Dim rowValue As String = String.Format(dgv_Velraren.Item(0, rowIndex).Value)
         ' If no DeviceID is found, the status form is not opened, and a message appears only in
         ' debug mode.
         Dim DeviceID As String = (If(myICC.GetSQL(String.Format("SELECT DeviceID FROM plugin_velraren_agents WHERE ComputerID = '{0}'", rowValue)), ""))
